@@ -1,12 +1,11 @@
-Imports Microsoft.VisualBasic
 Imports System
 Imports OM_STINSTRN
-Imports THEMEPROCBSFRW.FRW
+Imports WELNONOFRW.FRW
 Imports System.Web.UI
-Imports THEMEPROCBS.Global_asax
+Imports WELNONO.Global_asax
 Imports System.Web.UI.WebControls
 Imports System.Web
-Imports THEMEPROCBS.STINSTRN_UtilityFunctions
+Imports WELNONO.STINSTRN_UtilityFunctions
 Partial Public Class UL_SISettings_Add
     Inherits System.Web.UI.Page
 

@@ -3,11 +3,10 @@ Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 Imports System.Web
 Imports System.Xml
-Imports THEMEPROCBSFRW.FRW
+Imports WELNONOFRW.FRW
 Imports OM_STINSTRN
 Imports System.Web.HttpServerUtility
 Imports System.Reflection
-Imports System.String
 Imports System.Diagnostics
 
 Partial Public Class UL_SISettings_Add

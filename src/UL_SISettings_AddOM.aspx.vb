@@ -5,8 +5,8 @@ Imports System.Xml
 Imports Microsoft.VisualBasic
 Imports System.Web.UI.WebControls
 Imports System.Web.UI
-Imports THEMEPROCBS.DAL_THEMEPROCBS
-Imports THEMEPROCBSFRW.FRW.TTExceptionHandler
+Imports WELNONO.DAL_WELNONO
+Imports WELNONOFRW.FRW.TTExceptionHandler
 Imports OM_STINSTRN
 Imports TTDateWeb.TTDate
 
@@ -60,15 +60,15 @@ Partial Public Class UL_SISettings_Add
     ''' This is False at the start of every request unless code sets it during that request.
     ''' </summary>
     Dim blnAllowOverride As Boolean = False
-    Private objAudTrl As New THEMEPROCBSFRW.FRW.TTAuditTrail.DAL_AuditTrial
+    Private objAudTrl As New WELNONOFRW.FRW.TTAuditTrail.DAL_AuditTrial
     Private objSecurity As New WELNONO.SAM.ClsSecurity
-    Private ObjTHEMEPROCBS As New clsTHEMEPROCBS
-    Private objXmlMsg As New THEMEPROCBSFRW.FRW.TTXMLMessage.clsXMLMessage
+    Private ObjTHEMEPROCBS As New clsWELNONO
+    Private objXmlMsg As New WELNONOFRW.FRW.TTXMLMessage.clsXMLMessage
     Private ObjOmMgr As New OM_MainPage
     Dim objOMan As New OM_SITskSettings
-    Private objErr As New THEMEPROCBSFRW.FRW.TTErrorHandler.ErrorHandler
-    Private objTdll As New THEMEPROCBSFRW.FRW.TTDeveloper.StrManip
-    Private objEncoder As New THEMEPROCBSFRW.FRW.TTDeveloper.Encoder
+    Private objErr As New WELNONOFRW.FRW.TTErrorHandler.ErrorHandler
+    Private objTdll As New WELNONOFRW.FRW.TTDeveloper.StrManip
+    Private objEncoder As New WELNONOFRW.FRW.TTDeveloper.Encoder
     Dim blnHasChildPage As Boolean = False
     ''' <summary>
     ''' Page names are held as literal file names, so renaming either .aspx file means updating

@@ -1,7 +1,7 @@
-Imports THEMEPROCBSFRW.FRW
-Imports THEMEPROCBSFRW.FRW.TTErrorHandler
+Imports WELNONOFRW.FRW
+Imports WELNONOFRW.FRW.TTErrorHandler
 Imports System.Xml
-Imports THEMEPROCBS.SAM
+Imports WELNONO.SAM
 Imports STINSTRN.OM
 Imports System.Web
 

@@ -22,7 +22,7 @@ Partial Public Class UL_SISettings_View
         Try
 
             Dim ds As New DataSet, i As Integer, MasterTabCount As Integer, PrntPgID As String, x As Integer, strXMLstrg As String
-            Dim xmlDoc As New Xml.XmlDocument, mInT As DateTime, MsmInT As TimeSpan, MaInT As DateTime
+            Dim xmlDoc As New System.Xml.XmlDocument, mInT As DateTime, MsmInT As TimeSpan, MaInT As DateTime
 
             ' A "MID" query string value takes precedence. Without one, the parent page ID comes
             ' from the first value in the hidden field, so the menu survives postbacks that drop
@@ -114,7 +114,7 @@ Partial Public Class UL_SISettings_View
             Throw
         End Try
     End Sub
-    Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As Xml.XmlDocument)
+    Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As System.Xml.XmlDocument)
         Dim StrPgCode As String
         Try
             ' The first hidden value is the page code. Each resource key is the page code, an

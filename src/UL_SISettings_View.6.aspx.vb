@@ -1,8 +1,8 @@
 Imports System.Data.SqlClient
 Imports System.Web.UI.WebControls
 Imports TTHeplerClass
-Imports THEMEPROCBSFRW.FRW
-Imports THEMEPROCBS.OM
+Imports WELNONOFRW.FRW
+Imports WELNONO.OM
 
 Imports Resources.STINSTRN
 Imports STINSTRN.DAL

@@ -6,10 +6,10 @@ Imports System.Data
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
-Imports THEMEPROCBSFRW.FRW.TTDeveloper
-Imports THEMEPROCBSFRW.FRW.TTXMLMessage
+Imports WELNONOFRW.FRW.TTDeveloper
+Imports WELNONOFRW.FRW.TTXMLMessage
 Imports System.Web.UI.ScriptManager
-Imports THEMEPROCBSFRW.FRW.TTXMLSchema
+Imports WELNONOFRW.FRW.TTXMLSchema
 
 #End Region
 Partial Public Class UL_SISettings_View

@@ -5,7 +5,7 @@ Imports System.Web.UI
 Imports System.Data
 Imports System.Web.UI.WebControls
 Imports TTDateWeb.clsTTDate
-Imports ThemeProcBS.TTRegion
+Imports WELNONO.TTRegion
 
 Partial Public Class UL_SISettings_View
     Inherits System.Web.UI.Page

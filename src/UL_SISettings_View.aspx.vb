@@ -3,12 +3,12 @@
 Imports System.Data
 Imports System.Data.SqlClient
 Imports System.Xml
-Imports THEMEPROCBSFRW.FRW.IO
-Imports THEMEPROCBSFRW.FRW.DOC
-Imports THEMEPROCBS.SAM.ClsSecurity
-Imports THEMEPROCBS.DAL_THEMEPROCBS
-Imports THEMEPROCBSFRW.FRW.TTAuditTrail.DAL_AuditTrial
-Imports THEMEPROCBSFRW.FRW.TTXMLMessage
+Imports WELNONOFRW.FRW.IO
+Imports WELNONOFRW.FRW.DOC
+Imports WELNONO.SAM.ClsSecurity
+Imports WELNONO.DAL_WELNONO
+Imports WELNONOFRW.FRW.TTAuditTrail.DAL_AuditTrial
+Imports WELNONOFRW.FRW.TTXMLMessage
 
 #End Region
 
@@ -179,17 +179,17 @@ Partial Class UL_SISettings_View
     ''' Overrides are off unless some later code sets this to True.
     ''' </summary>
     Private blnAllowOverride As Boolean = False
-    Private objAudTrl As THEMEPROCBSFRW.FRW.TTAuditTrail.DAL_AuditTrial = New THEMEPROCBSFRW.FRW.TTAuditTrail.DAL_AuditTrial
+    Private objAudTrl As WELNONOFRW.FRW.TTAuditTrail.DAL_AuditTrial = New WELNONOFRW.FRW.TTAuditTrail.DAL_AuditTrial
     Private objSecurity As SAM.ClsSecurity = New SAM.ClsSecurity
-    Private ObjTHEMEPROCBS As clsTHEMEPROCBS = New clsTHEMEPROCBS
+    Private ObjTHEMEPROCBS As clsWELNONO = New clsWELNONO
     Private objXmlMsg As New clsXMLMessage
     Private ObjOmMgr As New OM_MainPage
 
-    Private objErr As THEMEPROCBSFRW.FRW.TTErrorHandler.ErrorHandler = New THEMEPROCBSFRW.FRW.TTErrorHandler.ErrorHandler
+    Private objErr As WELNONOFRW.FRW.TTErrorHandler.ErrorHandler = New WELNONOFRW.FRW.TTErrorHandler.ErrorHandler
 
-    Private objTdll As THEMEPROCBSFRW.FRW.TTDeveloper.StrManip = New THEMEPROCBSFRW.FRW.TTDeveloper.StrManip
+    Private objTdll As WELNONOFRW.FRW.TTDeveloper.StrManip = New WELNONOFRW.FRW.TTDeveloper.StrManip
     Private objOMan As OM_SITskSettings = New OM_SITskSettings
-    Private objEncoder As THEMEPROCBSFRW.FRW.TTDeveloper.Encoder = New THEMEPROCBSFRW.FRW.TTDeveloper.Encoder
+    Private objEncoder As WELNONOFRW.FRW.TTDeveloper.Encoder = New WELNONOFRW.FRW.TTDeveloper.Encoder
     Private blnHasChildPage As Boolean = False
 
     ''' <summary>
