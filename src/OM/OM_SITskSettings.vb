@@ -542,7 +542,7 @@ Namespace Global.OM_STINSTRN
                 For Each DicLeg In FnGridLegs()
                     objAmt = DBNull.Value
                     If IsNumeric(DicLeg("Cr_Amt")) Then objAmt = CDec(Val(DicLeg("Cr_Amt")))
-                    ObjWELNONO.FnExecute("INSERT INTO SI_tTskSIDetl (OprBrID, SIID, RecState, HistNo, SeqNo, Cr_BrID, Cr_OprtnID, Cr_AcctID, Cr_Amt, StartDt, EndDt, LstExecDt, NxtExecDt, Freeze, FreezeUpto, CarryForward, MaxTimes, ResetFailure) VALUES (@Br, @Id, @St, 0, @Seq, @CrBr, @CrOp, @CrAc, @Amt, @Start, @End, @Lst, @Nxt, @Frz, @FrzUpto, @Carry, @Max, @Reset)", _
+                    ObjWELNONO.FnExecute("INSERT INTO SI_tTskSIDetl (OprBrID, SIID, RecState, HistNo, SeqNo, Cr_BrID, Cr_OprtnID, Cr_AcctID, Cr_Amt, StartDt, EndDt, LstExecDt, NxtExecDt, ""freeze"", FreezeUpto, CarryForward, MaxTimes, ResetFailure) VALUES (@Br, @Id, @St, 0, @Seq, @CrBr, @CrOp, @CrAc, @Amt, @Start, @End, @Lst, @Nxt, @Frz, @FrzUpto, @Carry, @Max, @Reset)", _
                         "Br", StrOprBrID, "Id", StrSIID, "St", StrState, "Seq", CInt(Val(DicLeg("SeqNo"))), "CrBr", DicLeg("Cr_BrID"), "CrOp", DicLeg("Cr_OprtnID"), "CrAc", DicLeg("Cr_AcctID"), "Amt", objAmt, _
                         "Start", FnToDate(DicLeg("StartDt"), ""), "End", FnToDate(DicLeg("EndDt"), ""), "Lst", FnToDate(DicLeg("LstExecDt"), ""), "Nxt", FnToDate(DicLeg("NxtExecDt"), ""), _
                         "Frz", DicLeg("Freeze"), "FrzUpto", FnToDate(DicLeg("FreezeUpto"), ""), "Carry", DicLeg("CarryForward"), "Max", If(IsNumeric(DicLeg("MaxTimes")), CInt(Val(DicLeg("MaxTimes"))), DBNull.Value), "Reset", DicLeg("ResetFailure"))
