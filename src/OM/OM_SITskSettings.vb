@@ -173,6 +173,7 @@ Namespace Global.OM_STINSTRN
                             Exit Select
                         End If
                         FnRow("TBLCONTROL")("Frequency") = FnFreqDescr(StrKind, IntEvery)
+                        ProcSetEnt("evOMSplValue", "<SCRIPT language='javascript'>FnShowFrequency('" & FnFreqDescr(StrKind, IntEvery) & "');</SCRIPT>")
                         objNext = FnToDate(FnStr(drLeg, "StartDt"), "")
                         If IsDBNull(objNext) Then objNext = FnBusDate()
                         Do While objNext < FnBusDate()
@@ -204,6 +205,7 @@ Namespace Global.OM_STINSTRN
                 objXmlMsg.FuncGetXMLString(StrXml, ColnEntVar, dsFlds, StrRtnErrMsg, ScrXmlSchema)
                 StrLang = If(FnEnt("evUsrBrwLang") <> "", FnEnt("evUsrBrwLang"), FnEnt("evBrDefLangId"))
                 LstMsgs = New List(Of String())
+                ProcSetEnt("evOMSplValue", "")
                 StrOprBrID = FnStr(FnRow("SI_tTskSIHdr"), "OprBrID")
                 StrSIID = FnStr(FnRow("SI_tTskSIHdr"), "SIID")
             Catch
