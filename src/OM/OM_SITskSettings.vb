@@ -709,7 +709,7 @@ Namespace Global.OM_STINSTRN
 
         Private Function FnHtml(ByVal StrText As String) As String
             Try
-                Return System.Web.HttpUtility.HtmlEncode(StrText)
+                Return System.Net.WebUtility.HtmlEncode(StrText)
             Catch
                 Throw
             End Try

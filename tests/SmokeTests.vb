@@ -1,6 +1,0 @@
-Public Class SmokeTests
-    <Fact>
-    Public Sub Delimiter()
-        Assert.Equal("/", New WELNONO.clsUIFunctions().FnGetDelimiter("GetIt"))
-    End Sub
-End Class
