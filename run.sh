@@ -32,7 +32,7 @@ setup() {
 }
 
 build() {
-  dotnet build src/WELNONO.vbproj -nologo -v q
+  dotnet build src/WELNONO.vbproj -nologo -v q -clp:ErrorsOnly
 }
 
 stop() {
@@ -84,7 +84,8 @@ NGINX
 tests() {
   start
   trap stop EXIT
-  WELNONO_URL="http://127.0.0.1:$PORT" dotnet test tests/WELNONO.Tests.vbproj -nologo
+  dotnet build tests/WELNONO.Tests.vbproj -nologo -v q -clp:ErrorsOnly
+  WELNONO_URL="http://127.0.0.1:$PORT" dotnet test tests/WELNONO.Tests.vbproj -nologo --no-build
 }
 
 case "${1:-}" in

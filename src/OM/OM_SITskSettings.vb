@@ -604,7 +604,7 @@ Namespace Global.OM_STINSTRN
         Private Sub ProcValidateAcct(ByVal StrBr As String, ByVal StrOp As String, ByVal StrAcct As String)
             Try
                 If FnExists("SELECT AcctId FROM tblAccount WHERE AcctId = @Ac AND BrId = @Br AND OprtnId = @Op", "Account ID", StrAcct, "Ac", StrAcct, "Br", StrBr, "Op", StrOp) Then
-                    If ObjWELNONO.FnGetValue("SELECT CyId FROM tblAccount WHERE AcctId = @Ac", "Ac", StrAcct) <> FnStr(FnRow("SI_tTskSIHdr"), "CyID") Then ProcAddMsg("Validations", "SI005", StrAcct, FnStr(FnRow("SI_tTskSIHdr"), "CyID"))
+                    If FnStr(FnRow("SI_tTskSIHdr"), "CyID") <> "" AndAlso ObjWELNONO.FnGetValue("SELECT CyId FROM tblAccount WHERE AcctId = @Ac", "Ac", StrAcct) <> FnStr(FnRow("SI_tTskSIHdr"), "CyID") Then ProcAddMsg("Validations", "SI005", StrAcct, FnStr(FnRow("SI_tTskSIHdr"), "CyID"))
                 End If
             Catch
                 Throw
