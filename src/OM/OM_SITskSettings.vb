@@ -81,7 +81,7 @@ Namespace Global.OM_STINSTRN
 
         '//F draft, C confirm, A approve, R reject, E execute, P print
         Public Function FnSetToDB(ByVal StrXml As String, ByVal blnAllowOverride As Boolean) As String()
-            Dim StrTag As String
+            Dim StrTag, StrMaker As String
             Try
                 ProcReadRequest(StrXml)
                 StrTag = FnEnt("evOprtnTag")
@@ -101,9 +101,10 @@ Namespace Global.OM_STINSTRN
                             ProcDeleteCopy("D")
                             ProcAddMsg("Process", "SI021", StrSIID)
                         Case "A"
-                            If ObjWELNONO.FnGetValue("SELECT MakerId FROM SI_tTskSIHdr WHERE OprBrID = @Br AND SIID = @Id AND RecState = 'U'", "Br", StrOprBrID, "Id", StrSIID) = "" Then
+                            StrMaker = ObjWELNONO.FnGetValue("SELECT MakerId FROM SI_tTskSIHdr WHERE OprBrID = @Br AND SIID = @Id AND RecState = 'U'", "Br", StrOprBrID, "Id", StrSIID)
+                            If StrMaker = "" Then
                                 ProcAddMsg("Validations", "SI002", StrSIID)
-                            ElseIf ObjWELNONO.FnGetValue("SELECT MakerId FROM SI_tTskSIHdr WHERE OprBrID = @Br AND SIID = @Id AND RecState = 'U'", "Br", StrOprBrID, "Id", StrSIID) = FnEnt("evUsrId") Then
+                            ElseIf StrMaker = FnEnt("evUsrId") Then
                                 ProcAddMsg("Validations", "SI012")
                             Else
                                 ProcMoveCopy("A", "H")
@@ -123,8 +124,10 @@ Namespace Global.OM_STINSTRN
                             ProcPrint()
                     End Select
                     If Not FnFailed() And InStr("FCAR", Right(StrTag, 1)) > 0 Then ProcSetStatus(Mid("DUA ", InStr("FCAR", Right(StrTag, 1)), 1))
-                Finally
                     ObjWELNONO.ProcEndTrans(Not FnFailed())
+                Catch
+                    ObjWELNONO.ProcEndTrans(False)
+                    Throw
                 End Try
                 Return FnReply()
             Catch
@@ -146,8 +149,10 @@ Namespace Global.OM_STINSTRN
                     ProcMoveCopy("A", "H")
                     ProcDeleteCopy("U")
                     ProcDeleteCopy("D")
-                Finally
                     ObjWELNONO.ProcEndTrans(True)
+                Catch
+                    ObjWELNONO.ProcEndTrans(False)
+                    Throw
                 End Try
                 ProcSetStatus(" ")
                 ProcAddMsg("Process", "SI024", StrSIID)

@@ -8,6 +8,7 @@ Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Collections.Specialized
 Imports System.Globalization
+Imports System.Xml
 
 Namespace WELNONOFRW.FRW
     Public Class Grid
