@@ -65,7 +65,7 @@ Namespace Global.OM_STINSTRN
                 If Not FnKeyGiven() Then Return FnReply()
                 Select Case Right(FnEnt("evOprtnTag"), 1)
                     Case "N"
-                        If FnCopyExists("D") Or FnCopyExists("U") Or FnCopyExists("A") Then ProcAddMsg("Validations", "SI001", StrSIID)
+                        If FnCopyExists("DUA") Then ProcAddMsg("Validations", "SI001", StrSIID)
                     Case "M"
                         If Not FnLoadCopy("U") AndAlso Not FnLoadCopy("A") Then ProcAddMsg("Validations", "SI002", StrSIID)
                     Case "V"
@@ -140,7 +140,7 @@ Namespace Global.OM_STINSTRN
             Try
                 ProcReadRequest(StrXml)
                 If Not FnKeyGiven() Then Return FnReply()
-                If Not (FnCopyExists("D") Or FnCopyExists("U") Or FnCopyExists("A")) Then
+                If Not FnCopyExists("DUA") Then
                     ProcAddMsg("Validations", "SI002", StrSIID)
                     Return FnReply()
                 End If
@@ -190,9 +190,7 @@ Namespace Global.OM_STINSTRN
                             drLeg("NxtExecDt") = FnDateStr(objNext)
                         End If
                     Case "btnHidden"
-                        ProcFillDescr(FnRow("SI_tTskSIHdr"), "OprBrID", "DOprBrID", "SELECT BrName FROM tblBranch WHERE BrId = @Code", "Branch ID")
-                        ProcFillDescr(FnRow("SI_tTskSIHdr"), "Dr_OprtnID", "DDr_OprtnID", "SELECT OprtnName FROM tblOperation WHERE OprtnId = @Code", "Operation ID")
-                        ProcFillDescr(FnRow("SI_tTskSIHdr"), "Dr_AcctID", "DDr_AcctID", "SELECT AcctName FROM tblAccount WHERE AcctId = @Code", "Account ID")
+                        ProcFillHdrDescr(True)
                         ProcFillDescr(drLeg, "Cr_BrID", "DCr_BrID", "SELECT BrName FROM tblBranch WHERE BrId = @Code", "Branch ID")
                         ProcFillDescr(drLeg, "Cr_OprtnID", "DCr_OprtnID", "SELECT OprtnName FROM tblOperation WHERE OprtnId = @Code", "Operation ID")
                         ProcFillDescr(drLeg, "Cr_AcctID", "DCr_AcctID", "SELECT AcctName FROM tblAccount WHERE AcctId = @Code", "Account ID")
@@ -410,16 +408,17 @@ Namespace Global.OM_STINSTRN
         '//A new SI (mode N) may not take a key that is already in use
         Private Function FnNewKeyTaken(ByVal StrTag As String) As Boolean
             Try
-                If Left(StrTag, 1) = "N" And (FnCopyExists("U") Or FnCopyExists("A")) Then ProcAddMsg("Validations", "SI001", StrSIID)
+                If Left(StrTag, 1) = "N" AndAlso FnCopyExists("UA") Then ProcAddMsg("Validations", "SI001", StrSIID)
                 Return FnFailed()
             Catch
                 Throw
             End Try
         End Function
 
-        Private Function FnCopyExists(ByVal StrState As String) As Boolean
+        '//Whether a copy in one of the states (letters of StrStates) exists
+        Private Function FnCopyExists(ByVal StrStates As String) As Boolean
             Try
-                Return ObjWELNONO.FnGetValue("SELECT COUNT(*) FROM SI_tTskSIHdr WHERE OprBrID = @Br AND SIID = @Id AND RecState = @St", "Br", StrOprBrID, "Id", StrSIID, "St", StrState) <> "0"
+                Return ObjWELNONO.FnGetValue("SELECT COUNT(*) FROM SI_tTskSIHdr WHERE OprBrID = @Br AND SIID = @Id AND STRPOS(@St, RecState) > 0", "Br", StrOprBrID, "Id", StrSIID, "St", StrStates) <> "0"
             Catch
                 Throw
             End Try
@@ -443,9 +442,7 @@ Namespace Global.OM_STINSTRN
                 For Each dcCol As DataColumn In FnRow("SI_tTskSIDetl").Table.Columns
                     FnRow("SI_tTskSIDetl")(dcCol) = DBNull.Value
                 Next
-                ProcFillDescr(drHdr, "OprBrID", "DOprBrID", "SELECT BrName FROM tblBranch WHERE BrId = @Code", "")
-                ProcFillDescr(drHdr, "Dr_OprtnID", "DDr_OprtnID", "SELECT OprtnName FROM tblOperation WHERE OprtnId = @Code", "")
-                ProcFillDescr(drHdr, "Dr_AcctID", "DDr_AcctID", "SELECT AcctName FROM tblAccount WHERE AcctId = @Code", "")
+                ProcFillHdrDescr(False)
                 ProcSetStatus(StrState, drCopy("HistNo"))
                 Return True
             Catch
@@ -589,6 +586,18 @@ Namespace Global.OM_STINSTRN
             End Try
         End Sub
 
+        '//Descriptions of the header codes; with blnCheck an unknown code gives a message
+        Private Sub ProcFillHdrDescr(ByVal blnCheck As Boolean)
+            Dim drHdr As DataRow = FnRow("SI_tTskSIHdr")
+            Try
+                ProcFillDescr(drHdr, "OprBrID", "DOprBrID", "SELECT BrName FROM tblBranch WHERE BrId = @Code", If(blnCheck, "Branch ID", ""))
+                ProcFillDescr(drHdr, "Dr_OprtnID", "DDr_OprtnID", "SELECT OprtnName FROM tblOperation WHERE OprtnId = @Code", If(blnCheck, "Operation ID", ""))
+                ProcFillDescr(drHdr, "Dr_AcctID", "DDr_AcctID", "SELECT AcctName FROM tblAccount WHERE AcctId = @Code", If(blnCheck, "Account ID", ""))
+            Catch
+                Throw
+            End Try
+        End Sub
+
         Private Function FnExists(ByVal StrSql As String, ByVal StrField As String, ByVal StrCode As String, ByVal ParamArray ArrParams() As Object) As Boolean
             Try
                 If StrCode = "" Then
@@ -652,13 +661,12 @@ Namespace Global.OM_STINSTRN
             Dim DtNext As DateTime
             Dim StrKind As String
             Dim IntEvery, IntDone As Integer
-            Dim drHdr As DataRow
             Try
-                dsLegs = ObjWELNONO.FnGetDataSet("SELECT h.FreqDet, h.InActive, d.* FROM SI_tTskSIHdr h JOIN SI_tTskSIDetl d ON d.OprBrID = h.OprBrID AND d.SIID = h.SIID AND d.RecState = h.RecState AND d.HistNo = h.HistNo WHERE h.OprBrID = @Br AND h.SIID = @Id AND h.RecState = 'A' ORDER BY d.SeqNo", "Br", StrOprBrID, "Id", StrSIID)
                 If Not FnCopyExists("A") Then
                     ProcAddMsg("Validations", "SI002", StrSIID)
                     Exit Sub
                 End If
+                dsLegs = ObjWELNONO.FnGetDataSet("SELECT h.FreqDet, h.InActive, d.* FROM SI_tTskSIHdr h JOIN SI_tTskSIDetl d ON d.OprBrID = h.OprBrID AND d.SIID = h.SIID AND d.RecState = h.RecState AND d.HistNo = h.HistNo WHERE h.OprBrID = @Br AND h.SIID = @Id AND h.RecState = 'A' ORDER BY d.SeqNo", "Br", StrOprBrID, "Id", StrSIID)
                 For Each drLeg As DataRow In dsLegs.Tables(0).Rows
                     If Not FnReadFreq(If(IsDBNull(drLeg("FreqDet")), "", drLeg("FreqDet")), StrKind, IntEvery) Or FnStr(drLeg, "InActive") = "Y" Then Continue For
                     If IsDBNull(drLeg("NxtExecDt")) OrElse drLeg("NxtExecDt") > DtBus Then Continue For
