@@ -8,7 +8,6 @@ Public Class PageEventTests
     Public Sub J13_Execute_MovesTheDueLegsOn()
         Dim StrId As String = WebSession.FnNewId("E")
         Dim objWeb As WebSession = WebSession.FnAuthorised(StrId, WebSession.FnLeg(1, "001", "SB0001", "100", StrBus, StrBus) & WebSession.FnLeg(2, "001", "SB0001", "5", StrBus, "20/01/2027"))
-        WebSession.FnDbValue("UPDATE SI_tTskSIHdr SET FreqDet = '<FREQ KIND=""M"" INTERVAL=""1"" />' WHERE SIID = @Id", "Id", StrId)
         objWeb.FnTool("M", "TXTOprBrID", "001", "TXTSIID", StrId).FnTool("E")
         Assert.Equal("1 credit leg(s) executed.", objWeb.FnMessage())
         Assert.Equal("15/01/2027 15/02/2027 20/01/2027", WebSession.FnDbValue("SELECT to_char(MIN(LstExecDt), 'DD/MM/YYYY') || ' ' || string_agg(to_char(NxtExecDt, 'DD/MM/YYYY'), ' ' ORDER BY SeqNo) FROM SI_tTskSIDetl WHERE SIID = @Id AND RecState = 'A'", "Id", StrId))
@@ -27,6 +26,7 @@ Public Class PageEventTests
         Assert.Contains("Standing Instruction 001 / " & StrId, StrReport)
         Assert.Contains("Monthly rent", StrReport)
         Assert.Contains("<td>SB0001</td>", StrReport)
+        Assert.Contains("<td>Every 1 month(s)</td>", StrReport)
         Assert.Contains("<td>Authorised</td>", StrReport)
     End Sub
 

@@ -156,7 +156,7 @@ Public Class WebSession
     Public Shared Function FnMakerSave(ByVal StrSIID As String, ByVal StrLetter As String, ByVal StrGrid As String, Optional ByVal StrDescr As String = "Monthly rent") As WebSession
         Dim objWeb As New WebSession
         objWeb.FnSignIn("MAKER1").FnOpen("UL_SISettings_Add").FnTool("N", "TXTOprBrID", "001", "TXTSIID", StrSIID)
-        Return objWeb.FnTool(StrLetter, "CBOCyID", "USD", "MULSIDescr", StrDescr, "TXTDr_OprtnID", "CA", "TXTDr_AcctID", "CA0001", "GRDCRDTDET", "<GRID>" & StrGrid & "</GRID>")
+        Return objWeb.FnTool(StrLetter, "CBOCyID", "USD", "MULSIDescr", StrDescr, "TXTDr_OprtnID", "CA", "TXTDr_AcctID", "CA0001", "HDNFreqDet", "<FREQ KIND=""M"" INTERVAL=""1"" />", "GRDCRDTDET", "<GRID>" & StrGrid & "</GRID>")
     End Function
 
     '//An authorised SI: confirmed by the maker, approved by the checker

@@ -177,7 +177,6 @@ Namespace Global.OM_STINSTRN
                             ProcAddMsg("Validations", "SI013")
                             Exit Select
                         End If
-                        FnRow("TBLCONTROL")("Frequency") = FnFreqDescr(StrKind, IntEvery)
                         ProcSetEnt("evOMSplValue", "<SCRIPT language='javascript'>FnShowFrequency('" & FnFreqDescr(StrKind, IntEvery) & "');</SCRIPT>")
                         objNext = FnToDate(FnStr(drLeg, "StartDt"), "")
                         If IsDBNull(objNext) Then objNext = FnBusDate()
@@ -203,9 +202,13 @@ Namespace Global.OM_STINSTRN
 #End Region
 
 #Region "Request and Reply"
+        '//The page never sends TBLCONTROL.Frequency: its description comes from the frequency XML
         Private Sub ProcReadRequest(ByVal StrXml As String)
+            Dim StrKind As String
+            Dim IntEvery As Integer
             Try
                 objXmlMsg.FuncGetXMLString(StrXml, ColnEntVar, dsFlds, StrRtnErrMsg, ScrXmlSchema)
+                If FnReadFreq(FnStr(FnRow("TBLCONTROL"), "FreqDet"), StrKind, IntEvery) Then FnRow("TBLCONTROL")("Frequency") = FnFreqDescr(StrKind, IntEvery)
                 StrLang = If(FnEnt("evUsrBrwLang") <> "", FnEnt("evUsrBrwLang"), FnEnt("evBrDefLangId"))
                 LstMsgs = New List(Of String())
                 ProcSetEnt("evOMSplValue", "")
