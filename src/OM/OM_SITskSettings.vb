@@ -177,7 +177,7 @@ Namespace Global.OM_STINSTRN
                             ProcAddMsg("Validations", "SI013")
                             Exit Select
                         End If
-                        ProcSetEnt("evOMSplValue", "<SCRIPT language='javascript'>FnShowFrequency('" & FnFreqDescr(StrKind, IntEvery) & "');</SCRIPT>")
+                        ProcSetEnt("evOMSplValue", "<SCRIPT language='javascript'>FnShowFrequency('" & FnStr(FnRow("TBLCONTROL"), "Frequency") & "');</SCRIPT>")
                         objNext = FnToDate(FnStr(drLeg, "StartDt"), "")
                         If IsDBNull(objNext) Then objNext = FnBusDate()
                         Do While objNext < FnBusDate()
@@ -671,7 +671,7 @@ Namespace Global.OM_STINSTRN
                 End If
                 dsLegs = ObjWELNONO.FnGetDataSet("SELECT h.FreqDet, h.InActive, d.* FROM SI_tTskSIHdr h JOIN SI_tTskSIDetl d ON d.OprBrID = h.OprBrID AND d.SIID = h.SIID AND d.RecState = h.RecState AND d.HistNo = h.HistNo WHERE h.OprBrID = @Br AND h.SIID = @Id AND h.RecState = 'A' ORDER BY d.SeqNo", "Br", StrOprBrID, "Id", StrSIID)
                 For Each drLeg As DataRow In dsLegs.Tables(0).Rows
-                    If Not FnReadFreq(If(IsDBNull(drLeg("FreqDet")), "", drLeg("FreqDet")), StrKind, IntEvery) Or FnStr(drLeg, "InActive") = "Y" Then Continue For
+                    If Not FnReadFreq(FnStr(drLeg, "FreqDet"), StrKind, IntEvery) Or FnStr(drLeg, "InActive") = "Y" Then Continue For
                     If IsDBNull(drLeg("NxtExecDt")) OrElse drLeg("NxtExecDt") > DtBus Then Continue For
                     If Not IsDBNull(drLeg("StartDt")) AndAlso drLeg("StartDt") > DtBus Then Continue For
                     If Not IsDBNull(drLeg("EndDt")) AndAlso drLeg("EndDt") < DtBus Then Continue For
