@@ -383,15 +383,15 @@ Partial Public Class UL_SISettings_View
         Try
             ObjDSUpMnu = New DataSet
             ObjDSUpMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If ObjDSUpMnu.Tables.Count > 0 Then
+            If ObjDSUpMnu.Tables.Count > 0 AndAlso ObjDSUpMnu.Tables(0).Rows.Count > 0 Then
                 With ObjDSUpMnu.Tables(0).Rows(0)
                     StrPrevQryStr = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    StrSesnVal = FnChkDBNull(.Item("link").Trim, "String")
-                    StrScrLinkStr = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String") + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String") + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String") + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String")
+                    StrSesnVal = FnChkDBNull(.Item("link"), "String")
+                    StrScrLinkStr = FnChkDBNull(.Item("MnuType"), "String")
                     If StrScrLinkStr = "M" Then
                         StrFullLinkStr = StrSesnVal
                     Else

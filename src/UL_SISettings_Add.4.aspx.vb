@@ -97,16 +97,16 @@ Partial Public Class UL_SISettings_Add
                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
         Dim ODr As DataRow
         Dim LcPageQrySt As String
-        If oDs.Tables.Count > 0 Then
+        If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
             ODr = oDs.Tables(0).Rows(0)
             LcPageQrySt = HdnPageQryStrVal.Value
-            HdnPageQryStrVal.Value = FnChkDBNull(ODr("MId").Trim, "String") + "|"
-            HdnPageQryStrVal.Value += FnChkDBNull(ODr("ScrId").Trim, "String") + "|"
-            HdnPageQryStrVal.Value += FnChkDBNull(ODr("MenuPath").Trim, "String") + "|"
-            HdnPageQryStrVal.Value += FnChkDBNull(ODr("AccessRights").Trim, "String")
+            HdnPageQryStrVal.Value = FnChkDBNull(ODr("MId"), "String") + "|"
+            HdnPageQryStrVal.Value += FnChkDBNull(ODr("ScrId"), "String") + "|"
+            HdnPageQryStrVal.Value += FnChkDBNull(ODr("MenuPath"), "String") + "|"
+            HdnPageQryStrVal.Value += FnChkDBNull(ODr("AccessRights"), "String")
 
-            Dim MenuURl As String = FnChkDBNull(ODr("link").Trim, "String")
-            Dim MenuType As String = FnChkDBNull(ODr("MnuType").Trim, "String")
+            Dim MenuURl As String = FnChkDBNull(ODr("link"), "String")
+            Dim MenuType As String = FnChkDBNull(ODr("MnuType"), "String")
             Dim LcNavUrl As String
             If MenuType = "M" Then
                 LcNavUrl = MenuURl
@@ -132,16 +132,16 @@ Partial Public Class UL_SISettings_Add
                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
         Dim ODr As DataRow
         Dim LcPageQrySt As String
-        If oDs.Tables.Count > 0 Then
+        If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
             ODr = oDs.Tables(0).Rows(0)
             LcPageQrySt = HdnPageQryStrVal.Value
-            HdnPageQryStrVal.Value = FnChkDBNull(ODr("MId").Trim, "String") + "|"
-            HdnPageQryStrVal.Value += FnChkDBNull(ODr("ScrId").Trim, "String") + "|"
-            HdnPageQryStrVal.Value += FnChkDBNull(ODr("MenuPath").Trim, "String") + "|"
-            HdnPageQryStrVal.Value += FnChkDBNull(ODr("AccessRights").Trim, "String")
+            HdnPageQryStrVal.Value = FnChkDBNull(ODr("MId"), "String") + "|"
+            HdnPageQryStrVal.Value += FnChkDBNull(ODr("ScrId"), "String") + "|"
+            HdnPageQryStrVal.Value += FnChkDBNull(ODr("MenuPath"), "String") + "|"
+            HdnPageQryStrVal.Value += FnChkDBNull(ODr("AccessRights"), "String")
 
-            Dim MenuURl As String = FnChkDBNull(ODr("link").Trim, "String")
-            Dim MenuType As String = FnChkDBNull(ODr("MnuType").Trim, "String")
+            Dim MenuURl As String = FnChkDBNull(ODr("link"), "String")
+            Dim MenuType As String = FnChkDBNull(ODr("MnuType"), "String")
             Dim LcNavUrl As String
             If MenuType = "M" Then
                 LcNavUrl = MenuURl

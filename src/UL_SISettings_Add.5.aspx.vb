@@ -319,6 +319,8 @@ Partial Public Class UL_SISettings_Add
             Dim Node As XmlNode
             Dim RecCount As Integer
 
+            ' Each row name is the resource key: the first hidden value, "_" and the control name.
+            strRecLableName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             ' Bind the lable names
             For RecCount = 0 To DView.Count - 1
                 ' This finds the DETAIL/Table entry whose PageCtlName matches the row name.

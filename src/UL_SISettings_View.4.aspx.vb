@@ -33,9 +33,8 @@ Partial Public Class UL_SISettings_View
             ' The first argument joins the screen id, the user id and the current time of day, so
             ' it differs on every call.
             dsTemp = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsTemp.Tables.Count > 0 Then
-                ' Only the table count is checked; the first table is expected to hold at least
-                ' one row.
+            If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
+                ' A lookup with no table or no row leaves the screen where it is.
                 Dim drTemp As DataRow = dsTemp.Tables(0).Rows(0)
                 ' The hidden field is overwritten below with the target menu's pipe-separated
                 ' values so FnRetPageHdnVal can read them back by position (1 MId, 2 ScrId, 3
@@ -43,12 +42,12 @@ Partial Public Class UL_SISettings_View
                 ' URL is built.
                 QryStrVal = HdnPageQryStrVal.Value
                 'We get only the Page instance so we add the Menu type to it similar to Top menu or left menu
-                HdnPageQryStrVal.Value = FnChkDBNull(drTemp("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTemp("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTemp("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTemp("AccessRights").Trim, "String")
-                strMenuLink = FnChkDBNull(drTemp("link").Trim, "String")
-                strMenuType = FnChkDBNull(drTemp("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drTemp("MId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTemp("ScrId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTemp("MenuPath"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTemp("AccessRights"), "String")
+                strMenuLink = FnChkDBNull(drTemp("link"), "String")
+                strMenuType = FnChkDBNull(drTemp("MnuType"), "String")
                 ' Menu type "M" opens the stored link without the query string.
                 If strMenuType = "M" Then
                     strOpenFrom = strMenuLink
@@ -816,12 +815,14 @@ Partial Public Class UL_SISettings_View
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
         Dim strCtlPrefix As String
         Try
+            ' The prefix is the first hidden value, the page code that starts each resource key.
+            strCtlPrefix = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             For intProTbCtr As Integer = 0 To DView.Count - 1
                 Dim xmlNdeLst As XmlNodeList
                 Dim xmlNde As XmlNode
                 Dim strlegnd As String
                 ' Mid from the prefix length plus 2 drops the prefix and one separator character.
-                ' For example, prefix "txt" and name "txt_Amount" give "Amount".
+                ' For example, prefix "SI02" and name "SI02_Cr_Amt" give "Cr_Amt".
                 strlegnd = "DETAIL/Table[PageCtlName='" + Mid(DView(intProTbCtr)("Name"), strCtlPrefix.Length + 2) + "']/PageCtlName"
                 xmlNde = xmlDoc.SelectSingleNode(strlegnd)
                 If Not IsNothing(xmlNde) Then

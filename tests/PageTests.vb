@@ -79,6 +79,8 @@ Public Class PageTests
         Assert.Equal(1, objWeb.FnLegCount())
         objWeb.FnTool("Z").FnTool("G", "TXTOprBrID", "001", "TXTSIID", StrId & "X")
         Assert.Equal("Standing instruction " & StrId & "X not found.", objWeb.FnMessage())
+        objWeb.FnAnswer("O").FnTool("Z").FnTool("G", "TXTOprBrID", "001", "TXTSIID", StrId & "'X")
+        Assert.Equal("Standing instruction " & StrId & "'X not found.", objWeb.FnMessage())
     End Sub
 
     <Fact>
@@ -158,6 +160,8 @@ Public Class PageTests
         Dim StrId As String = WebSession.FnNewId("H")
         Dim objWeb As WebSession = New WebSession().FnSignIn("CHECKER1").FnOpen("UL_SISettings_View").FnTool("H", "TXTOprBrID", "001", "TXTSIID", StrId)
         Assert.Equal("Standing instruction " & StrId & " not found.", objWeb.FnMessage())
+        objWeb.FnAnswer("O").FnTool("Z").FnTool("H", "TXTOprBrID", "001", "TXTSIID", StrId & "'X")
+        Assert.Equal("Standing instruction " & StrId & "'X not found.", objWeb.FnMessage())
         WebSession.FnAuthorised(StrId).FnTool("M", "TXTOprBrID", "001", "TXTSIID", StrId).FnTool("C", "MULSIDescr", "Second copy")
         Call New WebSession().FnSignIn("MAKER1").FnOpen("UL_SISettings_Add").FnTool("U", "TXTOprBrID", "001", "TXTSIID", StrId).FnTool("A")
         objWeb.FnAnswer("O").FnTool("Z").FnTool("H", "TXTOprBrID", "001", "TXTSIID", StrId)

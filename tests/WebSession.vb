@@ -129,9 +129,9 @@ Public Class WebSession
 
     '//The MSGVALUE of the message box the page opens; Nothing when it opens none
     Public Function FnMessage() As String
-        Dim objMatch As Match = Regex.Match(StrHtml, "FnDispMsg\('(.*?)',''")
+        Dim objMatch As Match = Regex.Match(StrHtml, "FnDispMsg\('((?:[^'\\]|\\.)*)',''")
         If Not objMatch.Success Then Return Nothing
-        Return WebUtility.HtmlDecode(Regex.Match(objMatch.Groups(1).Value, "<MSGVALUE>(.*?)</MSGVALUE>").Groups(1).Value)
+        Return WebUtility.HtmlDecode(Regex.Match(Regex.Unescape(objMatch.Groups(1).Value), "<MSGVALUE>(.*?)</MSGVALUE>").Groups(1).Value)
     End Function
 
     Public Function FnLinkUp() As String

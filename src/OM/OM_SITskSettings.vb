@@ -247,13 +247,13 @@ Namespace Global.OM_STINSTRN
             End Try
         End Function
 
-        '//Message text from the resource store (the key itself when there is none); no quotes, the page puts it in script
+        '//Message text from the resource store (the key itself when there is none)
         Private Sub ProcAddMsg(ByVal StrType As String, ByVal StrKey As String, ByVal ParamArray ArrArgs() As Object)
             Dim StrText As String
             Try
                 StrText = objTdll.FNReadResource(StrKey, StrLang, "MSG")
                 If IsNothing(StrText) Then StrText = StrKey
-                LstMsgs.Add(New String() {StrType, String.Format(StrText, ArrArgs).Replace("'", "").Replace("""", "")})
+                LstMsgs.Add(New String() {StrType, String.Format(StrText, ArrArgs)})
             Catch
                 Throw
             End Try
