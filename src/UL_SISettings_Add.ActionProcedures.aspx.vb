@@ -23,10 +23,10 @@ Partial Public Class UL_SISettings_Add
             ColnEntVar(3).Add(Session("evLogTime"), "INNERTEXT")
             ColnEntVar(3).Add("evLogTime", "NAME")
             ColnEntVar(4) = New Collection
-            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), "INNERTEXT")
             ColnEntVar(4).Add("evMnuId", "NAME")
             ColnEntVar(5) = New Collection
-            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId), "INNERTEXT")
             ColnEntVar(5).Add("evScrId", "NAME")
             ColnEntVar(6) = New Collection
             ColnEntVar(6).Add("Z", "INNERTEXT")
@@ -53,7 +53,7 @@ Partial Public Class UL_SISettings_Add
             ColnEntVar(13).Add(Session("evBrDefLangId"), "INNERTEXT")
             ColnEntVar(13).Add("evBrDefLangId", "NAME")
             ColnEntVar(14) = New Collection
-            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights), "INNERTEXT")
             ColnEntVar(14).Add("evAccessRights", "NAME")
             ColnEntVar(15) = New Collection
             ColnEntVar(15).Add(Session("evDateTime"), "INNERTEXT")
@@ -93,8 +93,8 @@ Partial Public Class UL_SISettings_Add
     Private Sub ProcBtnUp() 
     Try
         Dim oDs As New DataSet
-        oDs = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, _
-                                    FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+        oDs = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + Session("evUsrId") + Now.TimeOfDay.ToString, _
+                                    FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Session("evUsrId"), Session("evJobRole"))
         Dim ODr As DataRow
         Dim LcPageQrySt As String
         If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
@@ -111,8 +111,8 @@ Partial Public Class UL_SISettings_Add
             If MenuType = "M" Then
                 LcNavUrl = MenuURl
             Else
-                LcNavUrl = MenuURl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" _
-                & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                LcNavUrl = MenuURl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId) & "&SCR=" _
+                & FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)
             End If
 
             HdnPageQryStrVal.Value = LcPageQrySt
@@ -128,8 +128,8 @@ Partial Public Class UL_SISettings_Add
     Private Sub ProcBtnClose() 
     Try
         Dim oDs As New DataSet
-        oDs = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, _
-                                    FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+        oDs = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + Session("evUsrId") + Now.TimeOfDay.ToString, _
+                                    FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Session("evUsrId"), Session("evJobRole"))
         Dim ODr As DataRow
         Dim LcPageQrySt As String
         If oDs.Tables.Count > 0 AndAlso oDs.Tables(0).Rows.Count > 0 Then
@@ -146,8 +146,8 @@ Partial Public Class UL_SISettings_Add
             If MenuType = "M" Then
                 LcNavUrl = MenuURl
             Else
-                LcNavUrl = MenuURl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" _
-                & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                LcNavUrl = MenuURl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId) & "&SCR=" _
+                & FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)
             End If
 
             HdnPageQryStrVal.Value = LcPageQrySt
@@ -165,7 +165,7 @@ Partial Public Class UL_SISettings_Add
     Private Sub AsgnEntColintoStorage()
         Try
             Dim lcStrScrId As String
-            lcStrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            lcStrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             If Session(lcStrScrId + "EntColl") Is Nothing Then
                 Session.Add(lcStrScrId + "EntColl", ColnEntVar)
             Else
@@ -179,7 +179,7 @@ Partial Public Class UL_SISettings_Add
     Private Sub GetEntColFrmStorage()
         Try
             Dim lcStrScrId As String
-            lcStrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            lcStrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             If Not Session(lcStrScrId + "EntColl") Is Nothing Then
                 ColnEntVar = Session(lcStrScrId + "EntColl")
             Else
@@ -193,7 +193,7 @@ Partial Public Class UL_SISettings_Add
     Private Sub AsgnDsfldsintoSession()
         Try
             Dim lcStrScrId As String
-            lcStrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            lcStrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             If Session(lcStrScrId + "Dsflds") Is Nothing Then
                 Session.Add(lcStrScrId + "Dsflds", dsFlds)
             Else
@@ -207,7 +207,7 @@ Partial Public Class UL_SISettings_Add
     Private Sub GetDsfldsFrmSession()
         Try
             Dim lcStrScrId As String
-            lcStrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            lcStrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             If Not Session(lcStrScrId + "Dsflds") Is Nothing Then
                 dsFlds = Session(lcStrScrId + "Dsflds")
             End If
@@ -239,9 +239,9 @@ Partial Public Class UL_SISettings_Add
 
     Private Sub ProcAsgnEntValues() 
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")

@@ -24,25 +24,25 @@ Partial Public Class UL_SISettings_Add
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrFrmName, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrFrmName, PageHdnValEnum.MId) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value &= Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value &= FnRetPageHdnVal(StrFrmName, 2) & "|"
+                HdnPageQryStrVal.Value &= FnRetPageHdnVal(StrFrmName, PageHdnValEnum.ScrId) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value &= Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value &= FnRetPageHdnVal(StrFrmName, 3) & "|"
+                HdnPageQryStrVal.Value &= FnRetPageHdnVal(StrFrmName, PageHdnValEnum.MenuPath) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value &= Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value &= FnRetPageHdnVal(StrFrmName, 4)
+                HdnPageQryStrVal.Value &= FnRetPageHdnVal(StrFrmName, PageHdnValEnum.AccRights)
             End If
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights)
             End If
         Catch
             Throw
@@ -112,7 +112,7 @@ Partial Public Class UL_SISettings_Add
 #Region " It will return the Action string "
     Private Function FnGetItAction()
         Try
-            Dim strFrmName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strFrmName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             Dim StrPrntTlBarAXN As String
             Dim KeyWords As String
             If Not Session(strFrmName & "PrntTlBarAXN") Is Nothing Then

@@ -16,14 +16,14 @@ Partial Public Class UL_SISettings_Add
             Dim StrScreenId As String
             Dim StrRights As String
             Dim StrPath As String
-            StrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrScreenId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
+            StrScreenId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
+            StrPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)
+            StrRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights)
 
             If Me.ToolTxt.Value.Trim = "G" Then
                 If Not blnFrmShowMsg Then 'This AuditTrail will write only when call is coming from onclick of Toolbar
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(DateAndTime.Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(DateAndTime.Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then ' Check whether the screen is in view mode to avoid double calling to EB
                     Session.Add(StrScreenId & "CALLED", "G") 'This is used in page_init to check whether its a call for getting some data from database.
@@ -43,7 +43,7 @@ Partial Public Class UL_SISettings_Add
                 End If
             ElseIf Me.ToolTxt.Value.Trim = "H" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(DateAndTime.Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(DateAndTime.Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScreenId & "CALLED", "H")
@@ -63,7 +63,7 @@ Partial Public Class UL_SISettings_Add
                 End If
             ElseIf Me.ToolTxt.Value.Trim = "U" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(DateAndTime.Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(DateAndTime.Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScreenId & "CALLED", "U")
@@ -92,7 +92,7 @@ Partial Public Class UL_SISettings_Add
             Dim StrToBeSearch As String = Request.Form("txtGetIt").ToUpper
             Dim MnuId As String
             Dim ColValueColl As New Collection
-            ColValueColl = objUIFunctions.FnGetItCommon(StrToBeSearch, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            ColValueColl = objUIFunctions.FnGetItCommon(StrToBeSearch, FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(ColValueColl) Then
                 SetFocus("txtGetIt")
                 Exit Function

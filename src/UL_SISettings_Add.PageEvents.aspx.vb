@@ -71,7 +71,7 @@ Partial Public Class UL_SISettings_Add
 
             'VALIDATION IS DONE HERE for 1)SECURITY 2)SESSION
             'THE ORDER SHOULD BE FOLLOWED
-            ValidateRtn = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), (Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString), Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            ValidateRtn = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), (Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString), Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' ValidateRtn(0) = "-1" means the menu right is valid, and any other value carries the
             ' message in ValidateRtn(1). The first failure shows the message and sets
             ' IsFromPostBack. The next request with that flag set leaves the screen through
@@ -127,7 +127,7 @@ Partial Public Class UL_SISettings_Add
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
                 'captions
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
 
                 FnFillcombo(CBOCyID, "CurrID")
 
@@ -153,7 +153,7 @@ Partial Public Class UL_SISettings_Add
                         Session.Remove("BtnTriggered")
                         Session.Remove("PrntIDs")
                         Dim strToolTxt As String
-                        strToolTxt = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN")
+                        strToolTxt = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + "PrntTlBarAXN")
                         ' An empty parent action leaves Page_Load here, which also skips writing
                         ' EntColl and Dsflds back to storage at the end.
                         If strToolTxt = "" Then Exit Sub
@@ -164,10 +164,10 @@ Partial Public Class UL_SISettings_Add
                         ' The shared Dsflds slot is filled from the parent-keyed copy, read back
                         ' into dsFlds below and then removed, so it does not carry over to another
                         ' screen.
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
@@ -240,7 +240,7 @@ Partial Public Class UL_SISettings_Add
         Try
             Dim strScript As String
             Dim StrPrntQryStr As String
-            StrPrntQryStr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrPrntQryStr = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             If IsPostBack = False Then
                 ' These parent-keyed slots are removed only after Page_Load has read PrntTlBarAXN,
                 ' so they serve one first load and do not replay the parent's toolbar action on a
@@ -383,7 +383,7 @@ Partial Public Class UL_SISettings_Add
                 If IsChildPage = True Then Session("BtnTriggered") = "BtnUp"
                 Me.ViewState("IsFromPostBack") = "False"
                 Dim strQry As String
-                strQry = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                strQry = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
                 ' Clearing the parent-keyed entity collection and dataset makes the next open of
                 ' this screen start from fresh values.
                 Session(strQry + "EntColl") = Nothing

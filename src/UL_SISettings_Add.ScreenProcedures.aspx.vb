@@ -31,7 +31,7 @@ Partial Public Class UL_SISettings_Add
             ViewState("FocusToCtrl") = Nothing
             ' The session key is prefixed with this screen's ID, so only this screen's stored
             ' parent toolbar action is dropped.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) & "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()
@@ -163,10 +163,10 @@ Partial Public Class UL_SISettings_Add
             Dim strlang As String
             Dim ScrType, ScrID As String
             Dim RetVal As Object
-            ScrType = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            ScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strlang = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrDefPB = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            ScrType = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
+            ScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
+            strlang = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)
+            StrDefPB = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights)
 
             RetVal = FnRetValues()
             Select Case RetVal
@@ -320,7 +320,7 @@ Partial Public Class UL_SISettings_Add
             Dim RecCount As Integer
 
             ' Each row name is the resource key: the first hidden value, "_" and the control name.
-            strRecLableName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strRecLableName = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
             ' Bind the lable names
             For RecCount = 0 To DView.Count - 1
                 ' This finds the DETAIL/Table entry whose PageCtlName matches the row name.
@@ -360,12 +360,12 @@ Partial Public Class UL_SISettings_Add
             If (Request.QueryString("MID") <> "") Then
                 strMID = Request.QueryString("MID")
             Else
-                strMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                strMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
             End If
 
             ' The first argument joins the user ID, the screen ID, today's date in
             ' Global_asax.DateFormat, two spaces and the time of day, so it differs between calls.
-            dsMenu = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), strMID, Session("evJobRole"))
+            dsMenu = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), strMID, Session("evJobRole"))
             dsMenu.DataSetName = "menubars"
 
             'Added for Exit case : Check whether the there is only one row and 'exit' is displayed in the columns
@@ -458,7 +458,7 @@ Partial Public Class UL_SISettings_Add
             Dim StrScrID As String
             ' The first hidden-field value prefixes each resource key, as in that value followed
             ' by _SIID.
-            StrScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            StrScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
             LTXTPGCaption.Text = FnAsgnCaptn(xmlDoc, "Standing Instruction Settings", "PGCaption", objTdll.FNReadResource(StrScrID & "_PGCaption", strlang, "CAPTION"))
 
             ' To retrieve the Available control captions

@@ -28,10 +28,10 @@ Partial Public Class UL_SISettings_Add
 
             ' Hidden positions 1 to 4 map to MID, SCR, MPT and ACR in the redirect query string.
             ' Changing this order changes what the entry page receives.
-            StrModuleid = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
-            StrScreenid = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
-            strMperilid = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
-            StrActionid = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            StrModuleid = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId)
+            StrScreenid = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
+            strMperilid = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)
+            StrActionid = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.AccRights)
 
             ' An Action letter not listed below matches no case. It only reaches the final save.
             Select Case Action
@@ -40,7 +40,7 @@ Partial Public Class UL_SISettings_Add
                     ' runs the action without logging it. Only the date is logged, because
                     ' Now.Date drops the time.
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                      , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Draft")
+                      , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Draft")
                     ' In view mode the action is not performed on this page. The chosen letter is
                     ' stored under the screen id plus "CALLED", the tag is switched, the screen
                     ' state is saved, and the entry page is opened with the same query values. For
@@ -73,12 +73,12 @@ Partial Public Class UL_SISettings_Add
                 ' page state through ProcMainPgOpenAction.
                 Case "V" 'View
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "View")
+                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "View")
                     FnChangeColValues("evOprtnTag", Action)
                     ProcMainPgOpenAction()
                 Case "D" 'Delete
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                      , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Delete")
+                      , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Delete")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         ' Asign Table
                         Session.Add(StrScreenid & "CALLED", "D")
@@ -101,7 +101,7 @@ Partial Public Class UL_SISettings_Add
 
                 Case "N" 'Add
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                      , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Add")
+                      , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Add")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScreenid & "CALLED", "N")
                         FnChangeColValues("evOprtnTag", Action)
@@ -122,7 +122,7 @@ Partial Public Class UL_SISettings_Add
 
                 Case "M" 'Modify
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Modify")
+                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Modify")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         ' Asign Table
                         Session.Add(StrScreenid & "CALLED", "M")
@@ -142,7 +142,7 @@ Partial Public Class UL_SISettings_Add
                     End If
                 Case "Z" ' Cancel
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                    , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Cancel")
+                    , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Cancel")
                     ' Cancel differs from the other actions. On a page that is not a child page in
                     ' view mode, it redirects and exits at once, skipping the final save. On a
                     ' child page in view mode, it updates the tag and saves, then falls through to
@@ -172,7 +172,7 @@ Partial Public Class UL_SISettings_Add
 
                 Case "C" ' Confirm
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Confirm")
+                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Confirm")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
 
                         Session.Add(StrScreenid & "CALLED", "C")
@@ -197,7 +197,7 @@ Partial Public Class UL_SISettings_Add
 
                 Case "A" ' Authorise
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Approval")
+                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Approval")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
 
 
@@ -224,7 +224,7 @@ Partial Public Class UL_SISettings_Add
 
                 Case "R" ' Reject
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Reject")
+                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Reject")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
 
 
@@ -249,7 +249,7 @@ Partial Public Class UL_SISettings_Add
                     End If
                 Case "L" ' Clear
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Clear")
+                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Clear")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
 
 
@@ -275,7 +275,7 @@ Partial Public Class UL_SISettings_Add
                     End If
                 Case "P" ' Print
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                    , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Print")
+                    , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Print")
                     ' Print has no view-mode branch. It always runs here and then restores the tag
                     ' saved in PreTBAction.
                     FnChangeColValues("evOprtnTag", Action)
@@ -284,7 +284,7 @@ Partial Public Class UL_SISettings_Add
 
                 Case "H" ' History
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "History")
+                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "History")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
 
 
@@ -310,7 +310,7 @@ Partial Public Class UL_SISettings_Add
                     End If
                 Case "G" ' Get Draft
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "GetDraft")
+                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "GetDraft")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
 
 
@@ -335,7 +335,7 @@ Partial Public Class UL_SISettings_Add
                     End If
                 Case "U" ' Get Unauthorised
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "GetUnauthorised")
+                       , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "GetUnauthorised")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
 
 
@@ -360,7 +360,7 @@ Partial Public Class UL_SISettings_Add
                     End If
                 Case "E" ' Execute
                     If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId") _
-                      , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "Execute")
+                      , FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, DateFormat), "Execute")
                     If (FnRtnColValue("evOprtnTag") = "V") Then
 
 

@@ -32,7 +32,7 @@ Partial Public Class UL_SISettings_View
             Dim QryStrVal As String
             ' The first argument joins the screen id, the user id and the current time of day, so
             ' it differs on every call.
-            dsTemp = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsTemp = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Session("evUsrId"), Session("evJobRole"))
             If dsTemp.Tables.Count > 0 AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
                 ' A lookup with no table or no row leaves the screen where it is.
                 Dim drTemp As DataRow = dsTemp.Tables(0).Rows(0)
@@ -54,7 +54,7 @@ Partial Public Class UL_SISettings_View
                 Else
                     ' This reads the overwritten field, so it must run before the restore. With
                     ' "M01|S07|Setup|RW" the link gets "?ACR=RW&MID=M01&SCR=S07&MPT=Setup".
-                    strOpenFrom = strMenuLink + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strOpenFrom = strMenuLink + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)
                 End If
 
                 ' Restores this page's own values; every later FnRetPageHdnVal call for this page,
@@ -87,7 +87,7 @@ Partial Public Class UL_SISettings_View
             ' Session keys are prefixed with the screen id (field 2 of the hidden field), so each
             ' screen keeps its own entry; screen "S07" uses "S07EntColl". Two pages with the same
             ' screen id in one session share the entry.
-            UniqueSessionVariable = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            UniqueSessionVariable = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             If Session(UniqueSessionVariable & "EntColl") Is Nothing Then                      'If the Session Object is Empty then
                 Session.Add(UniqueSessionVariable & "EntColl", ColnEntVar)                  'Add the Entity Variable Collection to Session
             Else                                                                            'Else
@@ -107,7 +107,7 @@ Partial Public Class UL_SISettings_View
     Private Sub GetEntColFrmStorage()                                                       'Sub Procedure to get the entity column from session
         Try
             Dim UniqueSessionVariable As String
-            UniqueSessionVariable = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            UniqueSessionVariable = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             If Session(UniqueSessionVariable & "EntColl") IsNot Nothing Then                  'If the Session Object is not Empty then
                 ColnEntVar = Session(UniqueSessionVariable & "EntColl")                     'Get the Entity Variable Collection from Session
             Else                                                                            'Else
@@ -131,7 +131,7 @@ Partial Public Class UL_SISettings_View
             Dim UniqueSessionVariable As String
             ' Same screen-id prefix as the entity collection; screen "S07" stores under
             ' "S07Dsflds".
-            UniqueSessionVariable = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            UniqueSessionVariable = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             If Session(UniqueSessionVariable & "Dsflds") Is Nothing Then                                'If the Session Object is Empty then
                 Session.Add(UniqueSessionVariable & "Dsflds", dsFlds)                                 'Add the Dataset(dsFlds) to Session
 
@@ -153,7 +153,7 @@ Partial Public Class UL_SISettings_View
     Private Sub GetDsfldsFrmSession()                                                       'Function Retreive the Dsflds from Session
         Try
             Dim UniqueSessionVariable As String
-            UniqueSessionVariable = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            UniqueSessionVariable = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             ' There is no fallback here. When the entry is absent, dsFlds keeps its current value,
             ' which is Nothing on a new page instance because fields are not kept between
             ' requests.
@@ -206,9 +206,9 @@ Partial Public Class UL_SISettings_View
         'Page Related Info
 
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)   'Menu Path
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)   'Menu Path
             'Checking the Session and assigning bankname, branchname values
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName") 'Organisation Name
@@ -528,7 +528,7 @@ Partial Public Class UL_SISettings_View
             ViewState("FocusToCtrl") = Nothing
             ' Drops this screen's stored toolbar action, kept under the screen id plus
             ' "PrntTlBarAXN".
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) & "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()                                                                   'Clearing the Header Controls
@@ -662,10 +662,10 @@ Partial Public Class UL_SISettings_View
             Dim strCurnRequest As String                                             'Current Request
             Dim retval As Object
 
-            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)                  'Retrieve the MenuId from the Page Qs Field
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)                   'Retrieve the Screen ID from the Page Qs Field
-            strMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)                'Retrieve the MenuPath from the Page QS Field
-            strCurnRequest = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)             'Retrieve the Current Request from the Page QS Field
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)                  'Retrieve the MenuId from the Page Qs Field
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)                   'Retrieve the Screen ID from the Page Qs Field
+            strMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)                'Retrieve the MenuPath from the Page QS Field
+            strCurnRequest = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights)             'Retrieve the Current Request from the Page QS Field
 
             ' On success, the collection and dataset are saved to the session under the screen-id
             ' keys before the redirect, so the page opened next reads the same entries.
@@ -816,7 +816,7 @@ Partial Public Class UL_SISettings_View
         Dim strCtlPrefix As String
         Try
             ' The prefix is the first hidden value, the page code that starts each resource key.
-            strCtlPrefix = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strCtlPrefix = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
             For intProTbCtr As Integer = 0 To DView.Count - 1
                 Dim xmlNdeLst As XmlNodeList
                 Dim xmlNde As XmlNode

@@ -320,7 +320,7 @@ Partial Public Class UL_SISettings_View
 
             i = i + 1
             ColnEntVar(i) = New Collection
-            ColnEntVar(i).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(i).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights), "INNERTEXT")
             ColnEntVar(i).Add("evAccessRights", "NAME")
 
             i = i + 1
@@ -382,7 +382,7 @@ Partial Public Class UL_SISettings_View
         Dim StrPrevQryStr As String
         Try
             ObjDSUpMnu = New DataSet
-            ObjDSUpMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            ObjDSUpMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Session("evUsrId"), Session("evJobRole"))
             If ObjDSUpMnu.Tables.Count > 0 AndAlso ObjDSUpMnu.Tables(0).Rows.Count > 0 Then
                 With ObjDSUpMnu.Tables(0).Rows(0)
                     StrPrevQryStr = HdnPageQryStrVal.Value

@@ -32,31 +32,31 @@ Partial Public Class UL_SISettings_View
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
 
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrHdnVal, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrHdnVal, PageHdnValEnum.MId) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
 
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHdnVal, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHdnVal, PageHdnValEnum.ScrId) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
 
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHdnVal, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHdnVal, PageHdnValEnum.MenuPath) & "|"
             End If
             ' ACR is the last of the four pipe-separated parts (MID|SCR|MPT|ACR), so no trailing
             ' pipe is added after it.
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHdnVal, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHdnVal, PageHdnValEnum.AccRights)
             End If
 
             ' HdnStrTag is changed only when the fourth part is non-empty; otherwise it keeps the
             ' value it already had.
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights) <> "" Then HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights)
         
         Catch
             Throw
@@ -160,7 +160,7 @@ Partial Public Class UL_SISettings_View
     Private Function FnGetItAction()
         Try
             Dim PageID As String
-            PageID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            PageID = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             ' Session keys are prefixed with the SCR part of the hidden value. Both the parent
             ' action and the called keywords must be present, or nothing is applied.
             If Not (Session(PageID & "PrntTlBarAXN") Is Nothing) Then

@@ -20,13 +20,13 @@ Partial Public Class UL_SISettings_View
             Dim StrScrPath As String
             Dim StrAccessRights As String
 
-            StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrScrPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrAccessRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
+            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
+            StrScrPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)
+            StrAccessRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights)
 
             If ToolTxt.Value.Trim = "G" Then
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScrId & "CALLED", "G")
                     FnChangeColValues("evOprtnTag", "G")
@@ -45,7 +45,7 @@ Partial Public Class UL_SISettings_View
                     AsgnDsfldsintoSession()
                 End If
             ElseIf ToolTxt.Value.Trim = "H" Then
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "History")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScrId & "CALLED", "H")
                     FnChangeColValues("evOprtnTag", "H")
@@ -65,7 +65,7 @@ Partial Public Class UL_SISettings_View
                 End If
 
             ElseIf ToolTxt.Value.Trim = "U" Then
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScrId & "CALLED", "U")
                     FnChangeColValues("evOprtnTag", "U")
@@ -99,7 +99,7 @@ Partial Public Class UL_SISettings_View
 
             StrGetItValue = Request.Form("txtGetIt").ToUpper
             objGetKey = New Collection
-            objGetKey = objUIFunctions.FnGetItCommon(StrGetItValue, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            objGetKey = objUIFunctions.FnGetItCommon(StrGetItValue, FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId), Session("evUsrId"), Session("evJobRole"))
 
             If IsNothing(objGetKey) Then
                 SetFocus("txtGetIt")

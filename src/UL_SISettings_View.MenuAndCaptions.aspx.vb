@@ -30,11 +30,11 @@ Partial Public Class UL_SISettings_View
             If Not Request.QueryString("MID") = "" Then
                 PrntPgID = Request.QueryString("MID")
             Else
-                PrntPgID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                PrntPgID = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
             End If
             ' The first argument joins the user ID, the second hidden value, the formatted date,
             ' two spaces and the time of day, so each call passes a different string.
-            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), PrntPgID, Session("evJobRole"))
+            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), PrntPgID, Session("evJobRole"))
             ds.DataSetName = "menubars"
 
             'checking the ds.table(1).rows count is 0 because when there are no submenu for any menu then there also one row is getting filled which we need to discard
@@ -119,7 +119,7 @@ Partial Public Class UL_SISettings_View
         Try
             ' The first hidden value is the page code. Each resource key is the page code, an
             ' underscore and the field key, read in the user's language.
-            StrPgCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            StrPgCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
 
             LTXTPGCaption.Text = FnAsgnCaptn(xmlDoc, "Standing Instruction Settings", "PGCaption", objTdll.FNReadResource(StrPgCode & "_PGCaption", strlang, "CAPTION"))
             LTXTOprBrID.Text = FnAsgnCaptn(xmlDoc, "Branch ID", "OprBrID", objTdll.FNReadResource(StrPgCode & "_OprBrID", strlang, "CAPTION"))

@@ -74,7 +74,7 @@ Partial Public Class UL_SISettings_View
             ' The session ID is the key used for the menu check and the audit entry.
             Session("UNQID") = Session.SessionID
 
-            ArrRtn = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), Session("evBrId"), Session("evJobRole"), strErrMsg)
+            ArrRtn = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), Session("evBrId"), Session("evJobRole"), strErrMsg)
 
             ' Only "-1" lets the load go on. Any other result shows the message page on the first
             ' pass and flags ViewState, so the next postback calls ProcBtnUp instead. Both paths
@@ -156,7 +156,7 @@ Partial Public Class UL_SISettings_View
                 ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
                 ' The audit entry is written only on the first load, not on postbacks.
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     Call ProcViewPgOpenAction()
                 End If
@@ -183,17 +183,17 @@ Partial Public Class UL_SISettings_View
                         ' An empty parent toolbar action ends the load here, before the entity
                         ' columns and dataset are written back to session at the end of this
                         ' method.
-                        StrOprTy = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN")
+                        StrOprTy = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + "PrntTlBarAXN")
                         If StrOprTy = "" Then Exit Sub
                         FnChangeColValues("evOprtnTag", StrOprTy, False)
                         GetEntColFrmStorage()
                         GetDsfldsFrmSession()
                         ' Session("Dsflds") holds the parent page's dataset only while the toolbar
                         ' action runs. It is read back into dsFlds and removed a few lines below.
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId) + "PrntTlBarAXN")
                         Call FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
@@ -262,7 +262,7 @@ Partial Public Class UL_SISettings_View
         Dim StrPageID As String
 
         Try
-            StrPageID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrPageID = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
             If Not IsPostBack Then
                 ' These per-page keys are cleared only after Page_Load has read PrntTlBarAXN. This
                 ' keeps them from affecting the next fresh open of the page.

@@ -33,10 +33,10 @@ Partial Class UL_SISettings_View
 
             ' Parts 1 to 4 of the hidden query-string value are read once here and reused to build
             ' the redirect URL. Part 1 is read again for each audit record.
-            strMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strScr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strMPT = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId)
+            strScr = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.ScrId)
+            strMPT = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MenuPath)
+            strACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.AccRights)
 
 
             ' A letter not listed below matches no case. Then only the storage calls after the
@@ -50,7 +50,7 @@ Partial Class UL_SISettings_View
                         ' always match the case name: Open writes "View" and Approve writes
                         ' "Approval". The date is today's date only, formatted with
                         ' Global_asax.DateFormat.
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Draft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Draft")
                     End If
                     
                     ' From view mode the action is not run here. The action letter is kept in
@@ -84,7 +84,7 @@ Partial Class UL_SISettings_View
                 Case "V" 'Open
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
                       
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "View")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "View")
                     End If
                    
                     FnChangeColValues("evOprtnTag", Action)
@@ -93,7 +93,7 @@ Partial Class UL_SISettings_View
                 Case "D" 'Delete
                     If Not blnFrmShowMsg Then  ''else part do not write audit trail update
                        
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     End If
                     
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -114,7 +114,7 @@ Partial Class UL_SISettings_View
                 Case "N" ' Add
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
                       
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Add")
                     End If
                    
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -135,7 +135,7 @@ Partial Class UL_SISettings_View
 
                 Case "M" 'Modify
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -156,7 +156,7 @@ Partial Class UL_SISettings_View
                 Case "Z" 'Cancel
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
                      
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Cancel")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -194,7 +194,7 @@ Partial Class UL_SISettings_View
                 Case "C" 'Confirm
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
                        
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -218,7 +218,7 @@ Partial Class UL_SISettings_View
                 Case "A" 'Approve
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
                        
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     End If
                     
 
@@ -242,7 +242,7 @@ Partial Class UL_SISettings_View
 
                 Case "R" 'Reject
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Reject")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -266,7 +266,7 @@ Partial Class UL_SISettings_View
                 Case "L" 'Clear
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
                         
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -290,7 +290,7 @@ Partial Class UL_SISettings_View
                 Case "P" 'Print
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
                        
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Print")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Print")
                     End If
 
                     ' Print has no view-mode redirect. It runs on this page whatever the current
@@ -303,7 +303,7 @@ Partial Class UL_SISettings_View
 
                 Case "H" 'History
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "History")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -322,7 +322,7 @@ Partial Class UL_SISettings_View
                     End If
                 Case "G" 'GetDraft
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -343,7 +343,7 @@ Partial Class UL_SISettings_View
                 Case "U" 'GetUnauthorised
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
                         
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -364,7 +364,7 @@ Partial Class UL_SISettings_View
                 Case "E" 'Execute
                     If Not blnFrmShowMsg Then ''else part do not write audit trail update
                         
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, PageHdnValEnum.MId), Format(Now.Date, Global_asax.DateFormat), "Execute")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
