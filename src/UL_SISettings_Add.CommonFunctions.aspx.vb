@@ -357,9 +357,9 @@ Partial Public Class UL_SISettings_Add
             For lastFieldIndex = 3 To lastIndex
                 Select Case lastFieldIndex
                     Case 3
-                        TXTOprBrID.Text = arrField(3).ToString()
+                        TXTOprBrID.Text = arrField(3)
                     Case 4
-                        TXTSIID.Text = arrField(4).ToString()
+                        TXTSIID.Text = arrField(4)
                 End Select
             Next
             If arrField.Length > 1 Then

@@ -127,19 +127,19 @@ Partial Public Class UL_SISettings_Add
                 dsFlds.Tables("SI_tTskSIHdr").Rows.Add(dr_Loop)
             End If
             With dsFlds.Tables("SI_tTskSIHdr").Rows(0)
-                .Item("DOprBrID") = DTXTOprBrID.Text.ToString
-                .Item("OprBrID") = TXTOprBrID.Text.ToString
-                .Item("DSIID") = DTXTSIID.Text.ToString
-                .Item("SIID") = TXTSIID.Text.ToString
+                .Item("DOprBrID") = DTXTOprBrID.Text
+                .Item("OprBrID") = TXTOprBrID.Text
+                .Item("DSIID") = DTXTSIID.Text
+                .Item("SIID") = TXTSIID.Text
                 ' Needs a selected currency item, because the value is read from SelectedItem.
-                .Item("CyID") = CBOCyID.SelectedItem.Value.ToString
+                .Item("CyID") = CBOCyID.SelectedItem.Value
                 ' The description is stored encoded. Retrieve decodes it, so both sides have to
                 ' change together.
-                .Item("SIDescr") = objEncoder.Encode(MULSIDescr.Text.ToString)
-                .Item("DDr_OprtnID") = DTXTDr_OprtnID.Text.ToString
-                .Item("Dr_OprtnID") = TXTDr_OprtnID.Text.ToString
-                .Item("DDr_AcctID") = DTXTDr_AcctID.Text.ToString
-                .Item("Dr_AcctID") = TXTDr_AcctID.Text.ToString
+                .Item("SIDescr") = objEncoder.Encode(MULSIDescr.Text)
+                .Item("DDr_OprtnID") = DTXTDr_OprtnID.Text
+                .Item("Dr_OprtnID") = TXTDr_OprtnID.Text
+                .Item("DDr_AcctID") = DTXTDr_AcctID.Text
+                .Item("Dr_AcctID") = TXTDr_AcctID.Text
                 .Item("InActive") = FnRtnBlnValue(CHKInActive)
             End With
 
@@ -149,9 +149,9 @@ Partial Public Class UL_SISettings_Add
                 dsFlds.Tables("TBLCONTROL").Rows.Add(dr_Loop)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("OpBrid") = HDNOpBrid.Value.ToString
-                .Item("FreqDet") = HDNFreqDet.Value.ToString
-                .Item("BusnDt") = HDNBusnDt.Value.ToString
+                .Item("OpBrid") = HDNOpBrid.Value
+                .Item("FreqDet") = HDNFreqDet.Value
+                .Item("BusnDt") = HDNBusnDt.Value
                 ' The grid's full state is stored as XML strings plus a record count. Only one
                 ' SI_tTskSIDetl row is kept, and it mirrors the entry fields rather than every
                 ' grid line.
@@ -168,24 +168,24 @@ Partial Public Class UL_SISettings_Add
                 dsFlds.Tables("SI_tTskSIDetl").Rows.Add(dr_Loop)
             End If
             With dsFlds.Tables("SI_tTskSIDetl").Rows(0)
-                .Item("DCr_BrID") = DTXTCr_BrID.Text.ToString
-                .Item("Cr_BrID") = TXTCr_BrID.Text.ToString
-                .Item("DCr_OprtnID") = DTXTCr_OprtnID.Text.ToString
-                .Item("Cr_OprtnID") = TXTCr_OprtnID.Text.ToString
-                .Item("DCr_AcctID") = DTXTCr_AcctID.Text.ToString
-                .Item("Cr_AcctID") = TXTCr_AcctID.Text.ToString
+                .Item("DCr_BrID") = DTXTCr_BrID.Text
+                .Item("Cr_BrID") = TXTCr_BrID.Text
+                .Item("DCr_OprtnID") = DTXTCr_OprtnID.Text
+                .Item("Cr_OprtnID") = TXTCr_OprtnID.Text
+                .Item("DCr_AcctID") = DTXTCr_AcctID.Text
+                .Item("Cr_AcctID") = TXTCr_AcctID.Text
                 .Item("Cr_Amt") = TTNCr_Amt.NumericValue
-                .Item("SeqNo") = TXTSeqNo.Text.ToString
-                .Item("StartDt") = TTDStartDt.Text.ToString
-                .Item("EndDt") = TTDEndDt.Text.ToString
+                .Item("SeqNo") = TXTSeqNo.Text
+                .Item("StartDt") = TTDStartDt.Text
+                .Item("EndDt") = TTDEndDt.Text
                 ' The execution dates are read from labels, so they carry back whatever was last
                 ' displayed.
-                .Item("LstExecDt") = LBLLstExecDt.Text.ToString
-                .Item("NxtExecDt") = LBLNxtExecDt.Text.ToString
+                .Item("LstExecDt") = LBLLstExecDt.Text
+                .Item("NxtExecDt") = LBLNxtExecDt.Text
                 ' Check boxes are stored as strings. FnRtnBlnValue and FnSetBlnValue are the pair
                 ' that convert them in each direction.
                 .Item("Freeze") = FnRtnBlnValue(CHKFreeze)
-                .Item("FreezeUpto") = TTDFreezeUpto.Text.ToString
+                .Item("FreezeUpto") = TTDFreezeUpto.Text
                 .Item("CarryForward") = FnRtnBlnValue(CHKCarryForward)
                 .Item("MaxTimes") = TTNMaxTimes.NumericValue
                 .Item("ResetFailure") = FnRtnBlnValue(CHKResetFailure)
@@ -196,10 +196,10 @@ Partial Public Class UL_SISettings_Add
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(dr_Loop)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
                 dr_Loop = dsFlds.Tables("TBLOMTASK").NewRow

@@ -213,11 +213,11 @@ Partial Public Class UL_SISettings_Add
             If IsChildPage = True Then
                 ' Focus is only set when TXTOprBrID is enabled, and both branches check the same
                 ' control.
-                If (CType(TXTOprBrID, WebControls.WebControl).Enabled = True) Then
+                If (TXTOprBrID.Enabled = True) Then
                     SetFocus("TXTOprBrID")
                 End If
             Else
-                If (CType(TXTOprBrID, WebControls.WebControl).Enabled = True) Then
+                If (TXTOprBrID.Enabled = True) Then
                     SetFocus("TXTOprBrID")
                 End If
             End If

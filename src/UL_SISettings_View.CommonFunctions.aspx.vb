@@ -415,9 +415,9 @@ Partial Public Class UL_SISettings_View
             For i = 3 To StrArr.Length - 1
                 Select Case i
                     Case 3
-                        CType(TXTOprBrID, TextBox).Text = StrArr(3).ToString
+                        TXTOprBrID.Text = StrArr(3)
                     Case 4
-                        CType(TXTSIID, TextBox).Text = StrArr(4).ToString
+                        TXTSIID.Text = StrArr(4)
                 End Select
             Next
             'Call FnToolBarMode function to Set toolbar to Modify mode

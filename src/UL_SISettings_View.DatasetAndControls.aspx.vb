@@ -143,18 +143,18 @@ Partial Public Class UL_SISettings_View
             ' Only row 0 of each table is written. Any further rows are ignored, and each call
             ' overwrites the values from the previous call.
             With dsFlds.Tables("SI_tTskSIHdr").Rows(0)
-                .Item("DOprBrID") = DTXTOprBrID.Text.ToString
-                .Item("OprBrID") = CType(TXTOprBrID, TextBox).Text.ToString
-                .Item("DSIID") = DTXTSIID.Text.ToString
-                .Item("SIID") = CType(TXTSIID, TextBox).Text.ToString
-                .Item("CyID") = VLBCyID.Text.ToString
+                .Item("DOprBrID") = DTXTOprBrID.Text
+                .Item("OprBrID") = TXTOprBrID.Text
+                .Item("DSIID") = DTXTSIID.Text
+                .Item("SIID") = TXTSIID.Text
+                .Item("CyID") = VLBCyID.Text
                 ' SIDescr is stored encoded and decoded again when read back into MULSIDescr.
                 ' Change both sides together or the description will not round-trip.
-                .Item("SIDescr") = objEncoder.Encode(MULSIDescr.Text.ToString)
-                .Item("DDr_OprtnID") = DVLBDr_OprtnID.Text.ToString
-                .Item("Dr_OprtnID") = VLBDr_OprtnID.Text.ToString
-                .Item("DDr_AcctID") = DVLBDr_AcctID.Text.ToString
-                .Item("Dr_AcctID") = VLBDr_AcctID.Text.ToString
+                .Item("SIDescr") = objEncoder.Encode(MULSIDescr.Text)
+                .Item("DDr_OprtnID") = DVLBDr_OprtnID.Text
+                .Item("Dr_OprtnID") = VLBDr_OprtnID.Text
+                .Item("DDr_AcctID") = DVLBDr_AcctID.Text
+                .Item("Dr_AcctID") = VLBDr_AcctID.Text
                 ' Checkbox states are kept as strings through FnRtnBlnValue and restored through
                 ' FnSetBlnValue. The two must agree on the stored format.
                 .Item("InActive") = FnRtnBlnValue(CHKInActive)
@@ -166,9 +166,9 @@ Partial Public Class UL_SISettings_View
                 dsFlds.Tables("TBLCONTROL").Rows.Add(drOMHdr)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("OpBrid") = HDNOpBrid.Value.ToString
-                .Item("FreqDet") = HDNFreqDet.Value.ToString
-                .Item("BusnDt") = HDNBusnDt.Value.ToString
+                .Item("OpBrid") = HDNOpBrid.Value
+                .Item("FreqDet") = HDNFreqDet.Value
+                .Item("BusnDt") = HDNBusnDt.Value
                 ' The credit-detail grid is saved as its grid XML, its totals XML, its deleted
                 ' rows and its record count. The same four properties are assigned on retrieve, so
                 ' all four must be kept for the grid to be rebuilt.
@@ -185,22 +185,22 @@ Partial Public Class UL_SISettings_View
                 dsFlds.Tables("SI_tTskSIDetl").Rows.Add(drTaskDetl)
             End If
             With dsFlds.Tables("SI_tTskSIDetl").Rows(0)
-                .Item("DCr_BrID") = DVLBCr_BrID.Text.ToString
-                .Item("Cr_BrID") = VLBCr_BrID.Text.ToString
-                .Item("DCr_OprtnID") = DVLBCr_OprtnID.Text.ToString
-                .Item("Cr_OprtnID") = VLBCr_OprtnID.Text.ToString
-                .Item("DCr_AcctID") = DVLBCr_AcctID.Text.ToString
-                .Item("Cr_AcctID") = VLBCr_AcctID.Text.ToString
-                .Item("Cr_Amt") = VLBCr_Amt.Text.ToString
-                .Item("SeqNo") = VLBSeqNo.Text.ToString
-                .Item("StartDt") = VLBStartDt.Text.ToString
-                .Item("EndDt") = VLBEndDt.Text.ToString
-                .Item("LstExecDt") = VLBLstExecDt.Text.ToString
-                .Item("NxtExecDt") = VLBNxtExecDt.Text.ToString
+                .Item("DCr_BrID") = DVLBCr_BrID.Text
+                .Item("Cr_BrID") = VLBCr_BrID.Text
+                .Item("DCr_OprtnID") = DVLBCr_OprtnID.Text
+                .Item("Cr_OprtnID") = VLBCr_OprtnID.Text
+                .Item("DCr_AcctID") = DVLBCr_AcctID.Text
+                .Item("Cr_AcctID") = VLBCr_AcctID.Text
+                .Item("Cr_Amt") = VLBCr_Amt.Text
+                .Item("SeqNo") = VLBSeqNo.Text
+                .Item("StartDt") = VLBStartDt.Text
+                .Item("EndDt") = VLBEndDt.Text
+                .Item("LstExecDt") = VLBLstExecDt.Text
+                .Item("NxtExecDt") = VLBNxtExecDt.Text
                 .Item("Freeze") = FnRtnBlnValue(CHKFreeze)
-                .Item("FreezeUpto") = VLBFreezeUpto.Text.ToString
+                .Item("FreezeUpto") = VLBFreezeUpto.Text
                 .Item("CarryForward") = FnRtnBlnValue(CHKCarryForward)
-                .Item("MaxTimes") = VLBMaxTimes.Text.ToString
+                .Item("MaxTimes") = VLBMaxTimes.Text
                 .Item("ResetFailure") = FnRtnBlnValue(CHKResetFailure)
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -208,10 +208,10 @@ Partial Public Class UL_SISettings_View
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drControlDef)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
                 drOMTask = dsFlds.Tables("TBLOMTASK").NewRow
@@ -246,9 +246,9 @@ Partial Public Class UL_SISettings_View
             End If
             With dsFlds.Tables("SI_tTskSIHdr").Rows(0)
                 DTXTOprBrID.Text = FnChkDBNull(.Item("DOprBrID"), "String")
-                CType(TXTOprBrID, TextBox).Text = FnChkDBNull(.Item("OprBrID"), "String")
+                TXTOprBrID.Text = FnChkDBNull(.Item("OprBrID"), "String")
                 DTXTSIID.Text = FnChkDBNull(.Item("DSIID"), "String")
-                CType(TXTSIID, TextBox).Text = FnChkDBNull(.Item("SIID"), "String")
+                TXTSIID.Text = FnChkDBNull(.Item("SIID"), "String")
                 VLBCyID.Text = FnChkDBNull(.Item("CyID"), "String")
                 MULSIDescr.Text = objEncoder.Decode(FnChkDBNull(.Item("SIDescr"), "String"))
                 DVLBDr_OprtnID.Text = FnChkDBNull(.Item("DDr_OprtnID"), "String")
@@ -342,7 +342,7 @@ Partial Public Class UL_SISettings_View
             VLBDr_AcctID.Text = ""
             ' Clearing passes a Boolean False, while retrieve passes the stored string, so
             ' FnSetBlnValue is called with both kinds of value.
-            FnSetBlnValue(CHKInActive, CType(False, Boolean))
+            FnSetBlnValue(CHKInActive, False)
             GRDCRDTDET.ClearGrid()
             DVLBCr_BrID.Text = ""
             VLBCr_BrID.Text = ""
@@ -356,11 +356,11 @@ Partial Public Class UL_SISettings_View
             VLBEndDt.Text = ""
             VLBLstExecDt.Text = ""
             VLBNxtExecDt.Text = ""
-            FnSetBlnValue(CHKFreeze, CType(False, Boolean))
+            FnSetBlnValue(CHKFreeze, False)
             VLBFreezeUpto.Text = ""
-            FnSetBlnValue(CHKCarryForward, CType(False, Boolean))
+            FnSetBlnValue(CHKCarryForward, False)
             VLBMaxTimes.Text = ""
-            FnSetBlnValue(CHKResetFailure, CType(False, Boolean))
+            FnSetBlnValue(CHKResetFailure, False)
             HDN_HDU_PK_ID.Value = ""
             HDN_URL.Value = ""
             HdnDynTlBrChange.Value = ""
@@ -380,7 +380,7 @@ Partial Public Class UL_SISettings_View
         Try
             ' Only the SIID pair is cleared; the OprBrID key keeps its value.
             DTXTSIID.Text = ""
-            CType(TXTSIID, TextBox).Text = ""
+            TXTSIID.Text = ""
         Catch
             Throw
         End Try
@@ -464,8 +464,8 @@ Partial Public Class UL_SISettings_View
         Try
             ' The cast to WebControl gives access to Enabled. It throws InvalidCastException if
             ' the control is not a WebControl.
-            CType(TXTOprBrID, WebControls.WebControl).Enabled = Enabled
-            CType(TXTSIID, WebControls.WebControl).Enabled = Enabled
+            TXTOprBrID.Enabled = Enabled
+            TXTSIID.Enabled = Enabled
         Catch
             Throw
         End Try
