@@ -1,11 +1,11 @@
 Imports System.Net.Http
 
-''' <summary>Jobs J13 to J21 of JOBS.md, driven through the pages of the running site.</summary>
+''' <summary>Execute, print, clear and cancel, frequency, field event, override, GetIt, close and parent, error page: driven through the pages of the running site.</summary>
 Public Class PageEventTests
     Private Shared ReadOnly StrBus As String = WebSession.StrBusnsDt
 
     <Fact>
-    Public Sub J13_Execute_MovesTheDueLegsOn()
+    Public Sub Execute_MovesTheDueLegsOn()
         Dim StrId As String = WebSession.FnNewId("E")
         Dim objWeb As WebSession = WebSession.FnAuthorised(StrId, WebSession.FnLeg(1, "001", "SB0001", "100", StrBus, StrBus) & WebSession.FnLeg(2, "001", "SB0001", "5", StrBus, "20/01/2027"))
         objWeb.FnTool("M", "TXTOprBrID", "001", "TXTSIID", StrId).FnTool("E")
@@ -16,7 +16,7 @@ Public Class PageEventTests
     End Sub
 
     <Fact>
-    Public Sub J14_Print_WritesAReportOfTheSIAndOpensIt()
+    Public Sub Print_WritesAReportOfTheSIAndOpensIt()
         Dim StrId As String = WebSession.FnNewId("P")
         Dim objWeb As WebSession = WebSession.FnAuthorised(StrId)
         objWeb.FnGet("/UI_login.aspx").FnOpen("UL_SISettings_View").FnTool("V", "TXTOprBrID", "001", "TXTSIID", StrId).FnTool("P")
@@ -31,7 +31,7 @@ Public Class PageEventTests
     End Sub
 
     <Fact>
-    Public Sub J15_ClearAndCancel()
+    Public Sub ClearAndCancel()
         Dim StrId As String = WebSession.FnNewId("L")
         Dim objWeb As WebSession = WebSession.FnMakerSave(StrId, "F", WebSession.FnLeg(1, "001", "SB0001", "10", StrBus))
         objWeb.FnAnswer("O")
@@ -45,7 +45,7 @@ Public Class PageEventTests
     End Sub
 
     <Fact>
-    Public Sub J16_Frequency_DescribesItAndGivesTheNextDate()
+    Public Sub Frequency_DescribesItAndGivesTheNextDate()
         Dim objWeb As WebSession = New WebSession().FnSignIn("MAKER1").FnOpen("UL_SISettings_Add").FnTool("N", "TXTOprBrID", "001", "TXTSIID", WebSession.FnNewId("Q"))
         objWeb.FnPost("BTNFrequency", New Dictionary(Of String, String) From {{"HDNFreqDet", "<FREQ KIND=""W"" INTERVAL=""2"" />"}, {"TTDStartDt", "05/01/2027"}})
         Assert.Equal("19/01/2027", objWeb.FnValue("LBLNxtExecDt"))
@@ -56,7 +56,7 @@ Public Class PageEventTests
     End Sub
 
     <Fact>
-    Public Sub J17_FieldEvent_FillsDescriptionsOrRefusesAnUnknownCode()
+    Public Sub FieldEvent_FillsDescriptionsOrRefusesAnUnknownCode()
         Dim objWeb As WebSession = New WebSession().FnSignIn("MAKER1").FnOpen("UL_SISettings_Add").FnTool("N", "TXTOprBrID", "001", "TXTSIID", WebSession.FnNewId("K"))
         objWeb.FnPost("btnHidden", New Dictionary(Of String, String) From {{"TXTDr_OprtnID", "CA"}, {"TXTDr_AcctID", "CA0001"}, {"TXTCr_BrID", "002"}})
         Assert.Null(objWeb.FnMessage())
@@ -69,7 +69,7 @@ Public Class PageEventTests
     End Sub
 
     <Fact>
-    Public Sub J18_BusinessRuleException_YesSavesWithOverride()
+    Public Sub BusinessRuleException_YesSavesWithOverride()
         Dim StrId As String = WebSession.FnNewId("B")
         Dim objWeb As WebSession = WebSession.FnMakerSave(StrId, "C", WebSession.FnLeg(1, "001", "SB0001", "10", "10/01/2027"))
         Assert.Equal("Credit leg 1: the start date is before the business date. Do you want to continue?", objWeb.FnMessage())
@@ -81,7 +81,7 @@ Public Class PageEventTests
     End Sub
 
     <Fact>
-    Public Sub J19_GetIt_OpensTheScreenInTheModeWithTheKeys()
+    Public Sub GetIt_OpensTheScreenInTheModeWithTheKeys()
         Dim StrId As String = WebSession.FnNewId("I")
         Dim objWeb As WebSession = WebSession.FnAuthorised(StrId)
         objWeb.FnPost("btnGetIt", New Dictionary(Of String, String) From {{"txtGetIt", "siv/V/001/" & StrId}})
@@ -95,7 +95,7 @@ Public Class PageEventTests
     End Sub
 
     <Fact>
-    Public Sub J20_CloseAndParent_GoToTheMenuLinks()
+    Public Sub CloseAndParent_GoToTheMenuLinks()
         Dim objWeb As WebSession = New WebSession().FnSignIn("MAKER1").FnOpen("UL_SISettings_Add").FnPost("BtnClose")
         Assert.Equal("/UI_login.aspx", objWeb.FnLinkUp())
         objWeb.FnGet("/UL_SISettings_View.aspx?ACR=VGUHPLZ&MID=SI02&SCR=SIENQ&MPT=SI&CHILD=YES")
@@ -104,7 +104,7 @@ Public Class PageEventTests
     End Sub
 
     <Fact>
-    Public Sub J21_AFailureShowsTheErrorPage()
+    Public Sub AFailureShowsTheErrorPage()
         Dim objWeb As WebSession = New WebSession().FnSignIn("MAKER1").FnOpen("UL_SISettings_Add")
         objWeb.FnPost("btnGetIt", New Dictionary(Of String, String) From {{"txtGetIt", Nothing}})
         Assert.EndsWith("/Includes/TTErrPage.aspx", objWeb.StrUrl)

@@ -1,9 +1,9 @@
-''' <summary>One test a job of JOBS.md, driven through the pages of the running site.</summary>
+''' <summary>Sign-in, opening the screens and the life of an SI, driven through the pages of the running site.</summary>
 Public Class PageTests
     Private Shared ReadOnly StrBus As String = WebSession.StrBusnsDt
 
     <Fact>
-    Public Sub J01_SignIn_ListsTheScreensWithTheirMenuValues()
+    Public Sub SignIn_ListsTheScreensWithTheirMenuValues()
         Dim objWeb As WebSession = New WebSession().FnSignIn("MAKER1")
         Assert.Contains("MAKER1 [SIOPS], Head Office, business date " & StrBus, objWeb.StrHtml)
         Assert.Contains("/UL_SISettings_Add.aspx?ACR=NMVFCARDGUHEPLZ&amp;MID=SI01&amp;SCR=SISET&amp;MPT=", objWeb.StrHtml)
@@ -11,7 +11,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J02_OpenScreens_CaptionsHeaderCurrenciesAndAudit()
+    Public Sub OpenScreens_CaptionsHeaderCurrenciesAndAudit()
         Dim IntAudits As Integer = CInt(WebSession.FnDbValue("SELECT COUNT(*) FROM tblAuditTrail WHERE Action = 'PageLoad'"))
         Dim objWeb As WebSession = New WebSession().FnSignIn("MAKER1").FnOpen("UL_SISettings_Add")
         Assert.Equal("Standing Instruction Maintenance", objWeb.FnText("LTXTPGCaption"))
@@ -30,14 +30,14 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J02a_OpenWithoutSignIn_SendsToTheSignInPage()
+    Public Sub OpenWithoutSignIn_SendsToTheSignInPage()
         Dim objWeb As WebSession = New WebSession().FnGet("/UL_SISettings_Add.aspx?ACR=NMVFCARDGUHEPLZ&MID=SI01&SCR=SISET&MPT=SI")
         Assert.Equal("/UI_login.aspx", objWeb.FnLinkUp())
         Assert.Equal("", objWeb.FnText("LTXTPGCaption"))
     End Sub
 
     <Fact>
-    Public Sub J02b_OpenWithoutMenuRights_ShowsTheSecurityMessageThenGoesUp()
+    Public Sub OpenWithoutMenuRights_ShowsTheSecurityMessageThenGoesUp()
         Dim objWeb As WebSession = New WebSession().FnSignIn("TELLER1").FnGet("/UL_SISettings_Add.aspx?ACR=NMVFCARDGUHEPLZ&MID=SI01&SCR=SISET&MPT=SI")
         Assert.Equal("You have no rights to this menu.", objWeb.FnMessage())
         Assert.Equal("", objWeb.FnText("LTXTPGCaption"))
@@ -45,7 +45,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J03_Add_OpensNonKeyFieldsAndRefusesAnExistingKey()
+    Public Sub Add_OpensNonKeyFieldsAndRefusesAnExistingKey()
         Dim StrId As String = WebSession.FnNewId("N")
         Dim objWeb As WebSession = New WebSession().FnSignIn("MAKER1").FnOpen("UL_SISettings_Add").FnTool("N", "TXTOprBrID", "001", "TXTSIID", StrId)
         Assert.Null(objWeb.FnMessage())
@@ -57,7 +57,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J04_GridLegs_AreSavedAsDetailRowsAndShownOnFetch()
+    Public Sub GridLegs_AreSavedAsDetailRowsAndShownOnFetch()
         Dim StrId As String = WebSession.FnNewId("G")
         Dim objWeb As WebSession = WebSession.FnAuthorised(StrId, WebSession.FnLeg(1, "001", "SB0001", "100", StrBus) & WebSession.FnLeg(2, "002", "SB0002", "25.5", StrBus))
         Assert.Equal("2", WebSession.FnDbValue("SELECT COUNT(*) FROM SI_tTskSIDetl WHERE SIID = @Id AND RecState = 'A'", "Id", StrId))
@@ -67,7 +67,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J05_Draft_SavesAndGetDraftLoadsIt()
+    Public Sub Draft_SavesAndGetDraftLoadsIt()
         Dim StrId As String = WebSession.FnNewId("F")
         Dim objWeb As WebSession = WebSession.FnMakerSave(StrId, "F", WebSession.FnLeg(1, "001", "SB0001", "10", StrBus), "Draft <one>")
         Assert.Equal("Standing instruction " & StrId & " saved as draft.", objWeb.FnMessage())
@@ -84,7 +84,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J06_Confirm_ValidatesThenGetUnauthorisedLoadsThePendingCopy()
+    Public Sub Confirm_ValidatesThenGetUnauthorisedLoadsThePendingCopy()
         Dim StrId As String = WebSession.FnNewId("C")
         Dim objWeb As WebSession = WebSession.FnMakerSave(StrId, "C", "")
         Assert.Equal("At least one credit leg is required.", objWeb.FnMessage())
@@ -97,7 +97,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J07_Approve_ByAnotherUserOnly()
+    Public Sub Approve_ByAnotherUserOnly()
         Dim StrId As String = WebSession.FnNewId("A")
         Dim objWeb As WebSession = WebSession.FnMakerSave(StrId, "C", WebSession.FnLeg(1, "001", "SB0001", "10", StrBus))
         objWeb.FnAnswer("O").FnTool("Z").FnTool("U", "TXTOprBrID", "001", "TXTSIID", StrId).FnTool("A")
@@ -109,7 +109,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J08_Reject_DropsThePendingCopy()
+    Public Sub Reject_DropsThePendingCopy()
         Dim StrId As String = WebSession.FnNewId("R")
         WebSession.FnMakerSave(StrId, "C", WebSession.FnLeg(1, "001", "SB0001", "10", StrBus))
         Dim objWeb As WebSession = New WebSession().FnSignIn("CHECKER1").FnOpen("UL_SISettings_Add").FnTool("U", "TXTOprBrID", "001", "TXTSIID", StrId).FnTool("R")
@@ -119,7 +119,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J09_Modify_LoadsTheRecordAndShowsAPendingChange()
+    Public Sub Modify_LoadsTheRecordAndShowsAPendingChange()
         Dim StrId As String = WebSession.FnNewId("M")
         Dim objWeb As WebSession = WebSession.FnAuthorised(StrId)
         objWeb.FnTool("M", "TXTOprBrID", "001", "TXTSIID", StrId)
@@ -132,7 +132,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J10_Open_ShowsTheRecordReadOnlyAndAnActionOpensTheAddScreen()
+    Public Sub Open_ShowsTheRecordReadOnlyAndAnActionOpensTheAddScreen()
         Dim StrId As String = WebSession.FnNewId("V")
         Dim objWeb As WebSession = WebSession.FnAuthorised(StrId)
         objWeb.FnGet("/UI_login.aspx").FnOpen("UL_SISettings_View").FnTool("V", "TXTOprBrID", "001", "TXTSIID", StrId)
@@ -146,7 +146,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J11_Delete_RemovesTheSIAndKeepsItsAuthorisedCopyInHistory()
+    Public Sub Delete_RemovesTheSIAndKeepsItsAuthorisedCopyInHistory()
         Dim StrId As String = WebSession.FnNewId("D")
         Dim objWeb As WebSession = WebSession.FnAuthorised(StrId).FnTool("D", "TXTOprBrID", "001", "TXTSIID", StrId)
         Assert.Equal("Standing instruction " & StrId & " deleted.", objWeb.FnMessage())
@@ -156,7 +156,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J12_History_ShowsTheLastReplacedAuthorisedCopy()
+    Public Sub History_ShowsTheLastReplacedAuthorisedCopy()
         Dim StrId As String = WebSession.FnNewId("H")
         Dim objWeb As WebSession = New WebSession().FnSignIn("CHECKER1").FnOpen("UL_SISettings_View").FnTool("H", "TXTOprBrID", "001", "TXTSIID", StrId)
         Assert.Equal("Standing instruction " & StrId & " not found.", objWeb.FnMessage())
